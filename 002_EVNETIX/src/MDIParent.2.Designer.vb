@@ -1,0 +1,55 @@
+Partial Class MDIParent
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents timFocus As System.Windows.Forms.Timer
+    Friend WithEvents tbbVieFront As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieBack As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieTop As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieIsoFront As System.Windows.Forms.ToolStripButton
+    Friend WithEvents miGroups As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmView As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents fgExplorer As System.Windows.Forms.TreeView
+    Friend WithEvents lblExpTree As System.Windows.Forms.Label
+    Friend WithEvents cmbEntities As System.Windows.Forms.ComboBox
+    Friend WithEvents lblDataTable As System.Windows.Forms.Label
+    Friend WithEvents splTable As System.Windows.Forms.Splitter
+    Friend WithEvents tbbRotate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbbProPerspective As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ctmVieRename As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmExpSetVieProperty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miVieShaFilled As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents miVieShaShaEdges As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents miVieShaNormals As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miOptColAndLines As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmExpCreView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbbVieLeft As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieRight As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieBottom As System.Windows.Forms.ToolStripButton
+    Friend WithEvents miVieBack As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miVieLeft As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miVieBottom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbbProParallel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ctmSMInput As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ctmSMINew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSMIRename As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSMIDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As ToolStripSeparator
+	Friend WithEvents ctmSMIShoInpForm As ToolStripMenuItem
+    Friend WithEvents ctmSMIImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSMIExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ctmSMICreMesh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbbShoExplorer As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbBackgroung As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbWireframe As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbFilled As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbFilEdges As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,55 @@
+Partial Class MDIParent
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tbbShaEdges As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbShaded As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbNormals As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbZoom As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbZoomWindow As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbTileWinHorizontally As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbCasWindows As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbTileWinVertically As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbbHelp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbPan As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieIsoBack As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbbVieNew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents miVieIsoBack As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miFileExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbbVieDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents miVieDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miVieRename As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmVieDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMesh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshHulLines As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshInpData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshSolver As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshHulLinImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshInpDatImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshInpDatExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshInpDatShoInpForm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshOutData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshOutDatImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmHullLines As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ctmImpHullLines As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmMeshData As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ctmMeshDataImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbbZoomFit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents miMeshHulLinShoData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents dgvTable As System.Windows.Forms.DataGridView
+    Friend WithEvents miMeshHulLinDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSections As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ctmSecImpPoint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSecRemPoint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miMeshHulLinNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmNewHullLines As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSecInsert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ctmSecRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbbMirModel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents stsMDI As System.Windows.Forms.StatusStrip
+    Friend WithEvents ctmGroups As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ctmGroAddToView As System.Windows.Forms.ToolStripMenuItem
+End Class
