@@ -63,7 +63,7 @@ namespace openglFramework
         {
             if (gl.IsList(ogl_list))
                 gl.DeleteLists(ogl_list, 1);
-            gl.NewList(ogl_list, OpenGL.GL_COMPILE);
+            gl.NewList(ogl_list, gl.GL_COMPILE);
             foreach (object o in entities)
             {
                 Standard.Entity e = (Standard.Entity)o;
@@ -72,7 +72,7 @@ namespace openglFramework
             gl.EndList();
             if (gl.IsList(ogl_list_edges))
                 gl.DeleteLists(ogl_list_edges, 1);
-            gl.NewList(ogl_list_edges, OpenGL.GL_COMPILE);
+            gl.NewList(ogl_list_edges, gl.GL_COMPILE);
             foreach (object o in entities)
             {
                 Standard.Entity e = (Standard.Entity)o;

@@ -314,7 +314,7 @@ namespace openglFramework
             // Size. Anything beyond the bitmap is clipped.
             bitmap = new Bitmap(Width-2, Height-2, PixelFormat.Format32bppArgb);
             Graphics g = Graphics.FromImage(bitmap);
-            Point p = new Point();
+            System.Drawing.Point p = new System.Drawing.Point();
             p = PointToScreen(p); 
             // Copying from the screen captures whatever is visible at that spot, including any
             // windows lying on top of the control.

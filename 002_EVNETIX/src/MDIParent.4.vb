@@ -214,7 +214,7 @@ Err_Handler:
             ShoHideCmd = False
         Else
             m_MruList.Add(FileName)
-            Me.Text = "EVNETIX - " + sbExtract(FileName, "\", False)
+            Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         End If
         Application.DoEvents()
         Call RefreshControls()

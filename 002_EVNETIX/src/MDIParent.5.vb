@@ -93,7 +93,7 @@ Partial Public Class MDIParent
         ' Type is assigned after serialization, so the file written by this call carries whatever
         ' Type held before it.
         Project.Type = "Ship"
-        Me.Text = "EVNETIX - " + sbExtract(FileName, "\", False)
+        Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         IsChanged = False
 
         Exit Sub

@@ -160,6 +160,8 @@ Partial Public Class MDIParent
         ' view is initialised and refreshed.
         Application.DoEvents()
         GLForm.Focus()
+        ' Focus raises no Enter on a hidden parent (or under Mono), so the view is made active here.
+        actOpenGL = GLForm
         Application.DoEvents()
         Project.Views.InitilizeActiveView()
         Application.DoEvents()
@@ -207,7 +209,7 @@ Partial Public Class MDIParent
         If FileName = "" Then
             Me.Text = "EVNETIX - Ship Mesh Generation and Visualization"
         Else
-            Me.Text = "EVNETIX - " + sbExtract(FileName, "\", False)
+            Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         End If
     End Sub
 #End Region
@@ -387,7 +389,7 @@ Partial Public Class MDIParent
         ' The file name is read here, before RemoveAt, because groups are matched by the name
         ' extracted from the file path.
         HullFile = Project.HullFiles.Item(iHull)
-        HullName = sbExtract(HullFile.Name, "\", False)
+        HullName = sbExtract(HullFile.Name, IO.Path.DirectorySeparatorChar, False)
         'Update groups
         If Not Project.Groups Is Nothing Then
             bFlag = False
@@ -562,7 +564,7 @@ Partial Public Class MDIParent
         ' example a missing manual or no program for .pdf files.
         On Error GoTo errHandler
         Application.DoEvents()
-        Process.Start(AppPath & "\User's Manual.pdf")
+        Process.Start(IO.Path.Combine(AppPath, "User's Manual.pdf"))
         Exit Sub
 errHandler:
         MsgBox(Err.Description)

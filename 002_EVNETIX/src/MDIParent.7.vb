@@ -250,7 +250,7 @@ Partial Public Class MDIParent
                     cod = Project.HullFiles.HullFile(i)
                     Dim namcod As String
                     namcod = cod.Name
-                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, "\", False))
+                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, IO.Path.DirectorySeparatorChar, False))
                     nodCol.Tag = "HL/" & i.ToString
                 Next
             End If
@@ -263,7 +263,7 @@ Partial Public Class MDIParent
                     cod = Project.SMInputFiles(i)
                     Dim namcod As String
                     namcod = cod.Name
-                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, "\", False))
+                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, IO.Path.DirectorySeparatorChar, False))
                     nodCol.Tag = "SMI/" & i.ToString
                 Next
             End If
@@ -284,7 +284,7 @@ Partial Public Class MDIParent
                     cod = Project.SMOutputFiles.Item(i)
                     Dim namcod As String
                     namcod = cod.Name
-                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, "\", False))
+                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, IO.Path.DirectorySeparatorChar, False))
                     nodCol.Tag = "SMO/" & i.ToString
                     ' Only the output file whose index equals iSMO gets GROUPS and property
                     ' children. The other files stay leaves.

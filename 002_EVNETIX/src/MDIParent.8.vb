@@ -56,7 +56,7 @@ Partial Public Class MDIParent
                     doc = New XmlDocument
                     ' The template is read from disk on every double-click; Load throws if the
                     ' file is missing or is not well-formed XML.
-                    doc.Load(AppPath & "\Templates\mgvini.xml")
+                    doc.Load(IO.Path.Combine(AppPath, "Templates", "mgvini.xml"))
                     FillShiAndMeshTemplate(doc)
                     FillDataFromSMIFile(iSMI)
                     tbbShoHideTable.Checked = True

@@ -351,8 +351,8 @@ Partial Public Class MDIParent
         tslMDIStatus.Text = "Mesh generation in progress..."
 
         ' The folder and the extension-free base name go to the worker through shared fields.
-        InputFilePath = sbExtract(SMI.Name, "\", True)
-        InputFileName = sbExtract(SMI.Name, "\", False)
+        InputFilePath = sbExtract(SMI.Name, IO.Path.DirectorySeparatorChar, True)
+        InputFileName = sbExtract(SMI.Name, IO.Path.DirectorySeparatorChar, False)
         InputFileName = sbExtract(InputFileName, ".", True)
         Application.DoEvents()
         Me.BackgroundWorker1.RunWorkerAsync()
@@ -405,7 +405,7 @@ ErrHand:
 
         ' The command goes through cmd's standard input. MMG.EXE receives the input name without
         ' its extension.
-        writer.WriteLine(SolverPath & "\MMG.EXE " & InputFileName)
+        writer.WriteLine(SolverPath & IO.Path.DirectorySeparatorChar & "MMG.EXE " & InputFileName)
         Application.DoEvents()
         writer.WriteLine("exit")
 
@@ -431,7 +431,7 @@ ErrHand:
                 Dim SMI As New strSMInput
                 For Each SMI In modProject.Project.SMInputFiles
                     If Not SMI.Name Is Nothing Then
-                        .clbInpFiles.Items.Add(sbExtract(SMI.Name, "\", True))
+                        .clbInpFiles.Items.Add(sbExtract(SMI.Name, IO.Path.DirectorySeparatorChar, True))
                     End If
                 Next
             End If
@@ -451,7 +451,7 @@ ErrHand:
                     If Not SMI.Name Is Nothing Then
                         ' This list shows the part sbExtract returns with False, while
                         ' miMeshSolRun_Click uses True. Unnamed entries are skipped in both.
-                        .clbInpFiles.Items.Add(sbExtract(SMI.Name, "\", False))
+                        .clbInpFiles.Items.Add(sbExtract(SMI.Name, IO.Path.DirectorySeparatorChar, False))
                     End If
                 Next
             End If

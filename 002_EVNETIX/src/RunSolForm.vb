@@ -21,13 +21,13 @@ Public Class RunSolForm
                         MsgBox("Can not find " & strInp.Name & ".", MsgBoxStyle.Critical, "EVNETIX Input Error")
                         Exit Sub
                     End If
-                    strInpFile = sbExtract(strInp.Name, "\")
+                    strInpFile = sbExtract(strInp.Name, IO.Path.DirectorySeparatorChar)
                 End If
                 ' All checked file names are joined with semicolons.
                 If strInpFiles = "" Then
-                    strInpFiles = sbExtract(strInp.Name, "\", 0)
+                    strInpFiles = sbExtract(strInp.Name, IO.Path.DirectorySeparatorChar, 0)
                 Else
-                    strInpFiles = strInpFiles & ";" & sbExtract(strInp.Name, "\", 0)
+                    strInpFiles = strInpFiles & ";" & sbExtract(strInp.Name, IO.Path.DirectorySeparatorChar, 0)
                 End If
             End If
         Next i

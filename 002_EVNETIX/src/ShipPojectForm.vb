@@ -141,7 +141,7 @@ Public Class ShipPojectForm
 
         ' The 80-character limit is checked on the text sbExtract returns. A longer name clears
         ' the box and is not added to Project.HullFiles.
-        If Len(sbExtract(Me.txtHFName.Text, "\", False)) > 80 Then
+        If Len(sbExtract(Me.txtHFName.Text, IO.Path.DirectorySeparatorChar, False)) > 80 Then
             MsgBox("Length of SM Mesh Input file name (*.hul) can not be longer than 80 characters.", MsgBoxStyle.Critical, "EVNETIX Input Error")
             Me.txtHFName.Text = ""
             Exit Sub

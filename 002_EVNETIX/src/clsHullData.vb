@@ -171,11 +171,11 @@ End Class
 ''' </summary>
 <Serializable()> Public Class clsSection
     Inherits CollectionBase
-    Default Public Property Section(ByVal ListID As Integer)
+    Default Public Property Section(ByVal ListID As Integer) As strSection
         Get
             Return List.Item(ListID)
         End Get
-        Set(value)
+        Set(value As strSection)
             List.Item(ListID) = value
         End Set
     End Property

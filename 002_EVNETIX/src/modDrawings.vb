@@ -1,3 +1,4 @@
+Imports EVNETIX.bvbColors
 Friend Module modDrawings
 
     Public OpenGLForms As New ArrayList
@@ -145,12 +146,12 @@ Error_Handler:
                             ' Maps the value onto 0..4 across the legend span, e.g. fields 10 and
                             ' 30 with value 25 give 15 / 20 * 4 = 3; Abs folds values below the
                             ' start back up the ramp.
-                            actWert = System.Math.Abs(actQuad.Properties.Item(iPropID - iPoints) - Val(minMax(1))) / proGrid * (4)
+                            actWert = System.Math.Abs(actQuad.Properties(iPropID - iPoints) - Val(minMax(1))) / proGrid * (4)
                         End If
                     Else
                         With modProject.Project.Properties.Item(iPropID)
                             proGrid = System.Math.Abs(.maxValue - .minValue)
-                            actWert = System.Math.Abs(actQuad.Properties.Item(iPropID - iPoints) - .minValue) / proGrid * (4)
+                            actWert = System.Math.Abs(actQuad.Properties(iPropID - iPoints) - .minValue) / proGrid * (4)
                         End With
                     End If
 

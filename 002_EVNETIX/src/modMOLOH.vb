@@ -215,7 +215,7 @@ L2:
         Dim grp As clsGroups = Project.Groups
         Dim newgrp = New clsGroup
         With newgrp
-            .Description = sbExtract(Project.HullFiles(HullFileID).Name, "\", False)
+            .Description = sbExtract(Project.HullFiles(HullFileID).Name, IO.Path.DirectorySeparatorChar, False)
             .Type = "HL"
         End With
         grp.Add(newgrp)
@@ -539,7 +539,7 @@ L2:
         ErrCode(0) = 1
 
         ' separate file name from path, then pass the path name first
-        Dim pp As String = sbExtract(SMIFileName, "\", True)
+        Dim pp As String = sbExtract(SMIFileName, IO.Path.DirectorySeparatorChar, True)
         Dim anyerror As Boolean
         ' String lengths are passed separately from the character buffers. The file-name length is
         ' that of the full path as passed.

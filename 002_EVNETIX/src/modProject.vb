@@ -17,10 +17,10 @@ Module modProject
     Public SaveFileDialog As New SaveFileDialog  'To ask for file to save
     Public ColorDialog As New ColorDialog        'To ask for a color
     ''' <summary>
-    ''' Mid is 1-based and LastIndexOf 0-based, so this keeps everything before the last backslash:
-    ''' "C:\Apps\evnetix.exe" gives "C:\Apps", with no trailing backslash.
+    ''' Mid is 1-based and LastIndexOf 0-based, so this keeps everything before the last separator:
+    ''' "C:\Apps\evnetix.exe" gives "C:\Apps", with no trailing separator.
     ''' </summary>
-    Public AppPath As String = Mid(Application.ExecutablePath, 1, Application.ExecutablePath.LastIndexOf("\"))    'application path
+    Public AppPath As String = Mid(Application.ExecutablePath, 1, Application.ExecutablePath.LastIndexOf(IO.Path.DirectorySeparatorChar))    'application path
     Public SolverPath As String = "C:\Progra~1\BVB\EVNETIX\Visualizer"
     Public IsChanged As Boolean = False          'is the project changed and needs to be saved?
     Public idgvTable As String                   'source table of data grid

@@ -187,7 +187,7 @@ Module modStrings
 
     'This version does not accept any number of separator
     Function sbExtract(ByVal actString As String, ByVal chSeparator As String, _
-                    ByVal leftPart As Boolean)
+                    Optional ByVal leftPart As Boolean = True)
 
         ' Splits at the last separator: "a.b.c" gives "a.b" when leftPart is set, else "c". With
         ' no separator the string is returned unchanged.
@@ -217,12 +217,12 @@ Module modStrings
     '//Directories and Files////////////////////////////////////////////////
     'Extract File Name
     Public Function FileTitle(ByVal file_name As String) As String
-        ' "C:\x\hull.mli" gives "hull.mli". A name with no backslash is returned as it is, and
+        ' "C:\x\hull.mli" gives "hull.mli". A name with no separator is returned as it is, and
         ' Nothing gives "".
         Dim pos As Integer
 
         If file_name Is Nothing Then Return ("")
-        pos = file_name.LastIndexOf("\")
+        pos = file_name.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
         If pos >= 0 Then Return (file_name.Substring(pos + 1))
         Return (file_name)

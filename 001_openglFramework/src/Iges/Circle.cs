@@ -7,7 +7,7 @@ namespace openglFramework.Iges
     /// </summary>
     public class Circle : Arc
     {
-        public Circle(float xCenter, float yCenter, float zCenter, float radius, Transformation t, System.Drawing.Color color)
+        public Circle(float xCenter, float yCenter, float zCenter, float radius, openglFramework.Geometry.Transformation t, System.Drawing.Color color)
             : base(xCenter, yCenter, zCenter, radius, 0, 360, t, color)
         {
         }

@@ -4,6 +4,7 @@ using System.Collections;
 using System.IO;
 using openglFramework.Geometry;
 using openglFramework.Iges;
+using Transformation = openglFramework.Geometry.Transformation;
 
 namespace openglFramework.Standard
 {

@@ -4,6 +4,7 @@ using System.Collections;
 using System.IO;
 using openglFramework.Iges;
 using openglFramework.Geometry;
+using Transformation = openglFramework.Geometry.Transformation;
 namespace openglFramework.Standard
 {
 	/// <summary>

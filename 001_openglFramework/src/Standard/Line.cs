@@ -89,17 +89,17 @@ namespace openglFramework.Standard
         {
             // Lighting is turned off and not turned back on, so drawing that follows stays unlit
             // until something enables it.
-            gl.Disable(OpenGL.GL_LIGHTING);
+            gl.Disable(gl.GL_LIGHTING);
             SetOpenGLColor();
 
-            gl.Begin(OpenGL.GL_LINES);
+            gl.Begin(gl.GL_LINES);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.End();
         }
         public override void DrawWithoutColor()
         {
-            gl.Begin(OpenGL.GL_LINES);
+            gl.Begin(gl.GL_LINES);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.End();
@@ -107,7 +107,7 @@ namespace openglFramework.Standard
         public override void DrawForSelection(Color indexMappedColor)
         {
             gl.Color3ub(indexMappedColor.R, indexMappedColor.G, indexMappedColor.B);
-            gl.Begin(OpenGL.GL_LINES);
+            gl.Begin(gl.GL_LINES);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.End();
@@ -169,7 +169,7 @@ namespace openglFramework.Standard
             // weight and leaves that width set for later primitives.
             base.Draw();
             gl.LineWidth(weight);
-            gl.Begin(OpenGL.GL_LINES);
+            gl.Begin(gl.GL_LINES);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.End();
@@ -189,7 +189,7 @@ namespace openglFramework.Standard
             gl.Color3ub(indexMappedColor.R, indexMappedColor.G, indexMappedColor.B);
             // The width is set and not restored, so it applies to whatever is drawn next.
             gl.LineWidth(weight);
-            gl.Begin(OpenGL.GL_LINES);
+            gl.Begin(gl.GL_LINES);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.End();

@@ -36,7 +36,7 @@ namespace openglFramework.Standard
 		/// </summary>
 		public override void Draw()
 		{
-			OpenGL.gl.Begin(OpenGL.QUADS);
+			OpenGL.gl.Begin(OpenGL.gl.QUADS);
 			OpenGL.gl.Normal3fv(normal);
 
 			// Each corner color is set just before its vertex so that vertex picks it up. Alpha is
@@ -87,7 +87,7 @@ namespace openglFramework.Standard
 			// Picking uses only the single index color, with no normal and no corner colors, so
 			// the read-back pixel maps straight to this entity.
 			OpenGL.gl.Color3ub(indexMappedColor.R,indexMappedColor.G,indexMappedColor.B);
-			OpenGL.gl.Begin(OpenGL.QUADS);
+			OpenGL.gl.Begin(OpenGL.gl.QUADS);
 			OpenGL.gl.Vertex3f(vertices[0,0],vertices[0,1],vertices[0,2]);
 			OpenGL.gl.Vertex3f(vertices[1,0],vertices[1,1],vertices[1,2]);
 			OpenGL.gl.Vertex3f(vertices[2,0],vertices[2,1],vertices[2,2]);

@@ -37,7 +37,7 @@ namespace openglFramework.Standard
         /// <param name="pattern"> Unsigned Short Integer for Pattern Variable.</param>
         /// <param name="color">Color for Color Variable.</param>
         public RichArc(float xCenter, float yCenter, float radius, float startAngle, float endAngle, float weight, ushort pattern, Color color) :
-            base(xCenter, yCenter, 0, radius, startAngle, endAngle, null, color) 
+            base(xCenter, yCenter, 0, radius, startAngle, endAngle, (Transformation)null, color) 
         {
             this.weight = weight;
             this.pattern = pattern;
@@ -54,7 +54,7 @@ namespace openglFramework.Standard
         /// <param name="weight">Float for Weight Variable.</param>
         /// <param name="color">Color for Color Variable.</param>
         public RichArc(float xCenter, float yCenter, float radius, float startAngle, float endAngle, float weight, Color color) :
-            base(xCenter, yCenter, 0, radius, startAngle, endAngle, null, color) 
+            base(xCenter, yCenter, 0, radius, startAngle, endAngle, (Transformation)null, color) 
         {
             this.weight = weight;
             // 0xFFFF sets every stipple bit, which draws a solid line.

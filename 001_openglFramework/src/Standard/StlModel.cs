@@ -7,6 +7,7 @@ using System.ComponentModel;
 using openglFramework.Geometry;
 using openglFramework.Iges;
 using openglFramework.GlControl;
+using Transformation = openglFramework.Geometry.Transformation;
 #endregion
 
 namespace openglFramework.Standard

@@ -178,7 +178,7 @@ namespace openglFramework.Standard
         {
             SetOpenGLColor();
 
-            gl.Begin(OpenGL.GL_QUADS);
+            gl.Begin(gl.GL_QUADS);
             // One normal is given for the whole quad, so all four corners are lit alike.
             gl.Normal3fv(normal);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
@@ -189,7 +189,7 @@ namespace openglFramework.Standard
         }
         public override void DrawWithoutColor()
         {
-            gl.Begin(OpenGL.GL_QUADS);
+            gl.Begin(gl.GL_QUADS);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.Vertex3f(vertices[2, 0], vertices[2, 1], vertices[2, 2]);
@@ -199,7 +199,7 @@ namespace openglFramework.Standard
         public override void DrawEdges()
         {
             gl.Color3ub(colorEdges.R, colorEdges.G, colorEdges.B);
-            gl.Begin(OpenGL.GL_QUADS);
+            gl.Begin(gl.GL_QUADS);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.Vertex3f(vertices[2, 0], vertices[2, 1], vertices[2, 2]);
@@ -208,7 +208,7 @@ namespace openglFramework.Standard
         }
         public override void DrawForShadow()
         {
-            gl.Begin(OpenGL.GL_QUADS);
+            gl.Begin(gl.GL_QUADS);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.Vertex3f(vertices[2, 0], vertices[2, 1], vertices[2, 2]);
@@ -273,7 +273,7 @@ namespace openglFramework.Standard
         public override void DrawForSelection(Color indexMappedColor)
         {
             gl.Color3ub(indexMappedColor.R, indexMappedColor.G, indexMappedColor.B);
-            gl.Begin(OpenGL.GL_QUADS);
+            gl.Begin(gl.GL_QUADS);
             gl.Vertex3f(vertices[0, 0], vertices[0, 1], vertices[0, 2]);
             gl.Vertex3f(vertices[1, 0], vertices[1, 1], vertices[1, 2]);
             gl.Vertex3f(vertices[2, 0], vertices[2, 1], vertices[2, 2]);

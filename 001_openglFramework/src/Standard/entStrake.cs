@@ -4,6 +4,7 @@ using System.Collections;
 using OpenGL;
 using openglFramework.Geometry;
 using openglFramework.Iges;
+using Transformation = openglFramework.Geometry.Transformation;
 
 namespace openglFramework.Standard
 {
@@ -723,11 +724,11 @@ namespace openglFramework.Standard
 		public override void AddIgesEntities(ArrayList igesEntities, ref int index)
 		{
 			//A quad is a ruled surface defined by two lines.
-			Line l1 = new Line(vertices[0,0], vertices[0,1], vertices[0,2], vertices[1,0], vertices[1,1], vertices[1,2], "01010000");
+			Iges.Line l1 = new Iges.Line(vertices[0,0], vertices[0,1], vertices[0,2], vertices[1,0], vertices[1,1], vertices[1,2], "01010000");
 			l1.AssignID(ref index);
 			l1.AddToTheList(igesEntities);
 
-			Line l2 = new Line(vertices[3,0], vertices[3,1], vertices[3,2], vertices[2,0], vertices[2,1], vertices[2,2], "01010000");
+			Iges.Line l2 = new Iges.Line(vertices[3,0], vertices[3,1], vertices[3,2], vertices[2,0], vertices[2,1], vertices[2,2], "01010000");
 			l2.AssignID(ref index);
 			l2.AddToTheList(igesEntities);
 

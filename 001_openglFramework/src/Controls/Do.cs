@@ -1,0 +1,7 @@
+namespace openglFramework.Controls
+{
+    /// <summary>
+    /// One interpreter step, held by an Element.
+    /// </summary>
+    internal delegate void Do();
+}

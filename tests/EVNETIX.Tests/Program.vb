@@ -1,0 +1,31 @@
+Imports System.Collections.ObjectModel
+Imports System.Reflection
+
+''' <summary>
+''' Starts the program's main window once for the whole run, as the program does when it is
+''' started without a file argument; every test then works on that running program.
+''' </summary>
+Public Module Program
+
+    Private _main As MDIParent
+
+    Public Function Main() As MDIParent
+        If _main Is Nothing Then
+            Dim app = Global.EVNETIX.My.MyProject.Application
+            ' The test runner's own arguments are not the program's: start it with none.
+            app.GetType().GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic) _
+                .SetValue(app, New ReadOnlyCollection(Of String)(New String() {}))
+            _main = Global.EVNETIX.My.MyProject.Forms.MDIParent
+            _main.Show()
+            Pump()
+        End If
+        Return _main
+    End Function
+
+    Public Sub Pump()
+        For i As Integer = 1 To 10
+            Application.DoEvents()
+        Next
+    End Sub
+
+End Module
