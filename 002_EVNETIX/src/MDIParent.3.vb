@@ -1658,7 +1658,9 @@ Partial Public Class MDIParent
         Me.IsMdiContainer = True
         Me.MainMenuStrip = Me.MenuStrip
         Me.Name = "MDIParent"
-        Me.ShowInTaskbar = False
+        ' Set before the window exists: changing it later (MDIParent_Load) makes Mono recreate the window,
+        ' and MDI children opened afterwards get no window.
+        Me.ShowInTaskbar = True
         Me.Text = "EVNETIX-Mesh Generation and Visualisation Tool"
         Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
         Me.MenuStrip.ResumeLayout(False)

@@ -1,5 +1,6 @@
 Imports System.Collections.ObjectModel
 Imports System.Reflection
+Imports System.Collections.Generic
 
 ''' <summary>
 ''' Starts the program's main window once for the whole run, as the program does when it is
@@ -8,6 +9,9 @@ Imports System.Reflection
 Public Module Program
 
     Private _main As MDIParent
+    ''' <summary>The views and view windows right after start-up, before any test changed them.</summary>
+    Public StartViews As New List(Of String)
+    Public StartWindows As New List(Of MainForm)
 
     Public Function Main() As MDIParent
         If _main Is Nothing Then
@@ -18,6 +22,12 @@ Public Module Program
             _main = Global.EVNETIX.My.MyProject.Forms.MDIParent
             _main.Show()
             Pump()
+            For Each v As clsView In modProject.Project.Views
+                StartViews.Add(v.Description)
+            Next
+            For Each f As Form In _main.MdiChildren
+                StartWindows.Add(f)
+            Next
         End If
         Return _main
     End Function
