@@ -6,19 +6,21 @@ cd "$(dirname "$0")"
 dotnet build EVNETIX.slnx -c Release -nologo -v q -clp:ErrorsOnly || exit 1
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 dlls=$(ls tests/*/bin/Release/net48/*.Tests.dll)
-export MONO_IOMAP=all
-rm -f /tmp/evnetix-tests.xml
+export MONO_IOMAP=all PATH="$(pwd)/stubs/cmd:$PATH"
+xml=$(mktemp --suffix .xml)
+run=(mono "$runner" $dlls -parallel none -noshadow -noappdomain -xml "$xml")
 if [ -z "${DISPLAY:-}" ]; then
-  xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" $dlls -parallel none -noshadow -xml /tmp/evnetix-tests.xml
+  xvfb-run -a -s "-screen 0 1280x1024x24" "${run[@]}"
 else
-  mono "$runner" $dlls -parallel none -noshadow -xml /tmp/evnetix-tests.xml
+  "${run[@]}"
 fi
-rc=$?
-python3 - <<'PY' || exit 1
-import xml.etree.ElementTree as ET
-r = ET.parse("/tmp/evnetix-tests.xml").getroot()
+# The verdict comes from the results file: Mono's WinForms finalizers can fault at process exit,
+# after every result has been written.
+python3 - "$xml" <<'PY'
+import sys, xml.etree.ElementTree as ET
+r = ET.parse(sys.argv[1]).getroot()
 p = sum(int(a.get("passed")) for a in r.iter("assembly"))
 f = sum(int(a.get("failed")) + int(a.get("errors", 0)) for a in r.iter("assembly"))
 print(f"{p} passed, {f} failed")
+sys.exit(1 if f or not p else 0)
 PY
-exit $rc

@@ -60,6 +60,8 @@ namespace openglFramework
         public EntityGroup gridlines;  //  lines
 
         public EntityGroup FEQuads;  // FE quads
+        // The view's own entities (imports, duplicates): the view draws them, the model sizes and selects them.
+        public EntityGroup viewEntities = new EntityGroup { list_mode = false };
 
 
         public float xSize, ySize, zSize;    // size of the model in the corresponding dimension
@@ -355,6 +357,7 @@ namespace openglFramework
             gridlines.SetSelectionForEntityGroup(selected);
             FEPoints.SetSelectionForEntityGroup(selected);
             FEQuads.SetSelectionForEntityGroup(selected);
+            viewEntities.SetSelectionForEntityGroup(selected);
         }
 
         public void InvertSelectionForAllEntities()
@@ -378,6 +381,7 @@ namespace openglFramework
             gridlines.InvertSelectionForEntityGroup();
             FEPoints.InvertSelectionForEntityGroup();
             FEQuads.InvertSelectionForEntityGroup();
+            viewEntities.InvertSelectionForEntityGroup();
         }
 
         /// <summary>
@@ -406,6 +410,7 @@ namespace openglFramework
             gridlines.FillArrayListWithSelectedEntities(ref selItems);
             FEPoints.FillArrayListWithSelectedEntities(ref selItems);
             FEQuads.FillArrayListWithSelectedEntities(ref selItems);
+            viewEntities.FillArrayListWithSelectedEntities(ref selItems);
         }
 
         /// <summary>
@@ -433,11 +438,11 @@ namespace openglFramework
             gridlines.FlipNormalsForSelectedEntities();
             FEPoints.FlipNormalsForSelectedEntities();
             FEQuads.FlipNormalsForSelectedEntities();
+            viewEntities.FlipNormalsForSelectedEntities();
         }
 
         /// <summary>
-        /// Removes the selected entities group by group. The shown calls cover eighteen of the
-        /// groups.
+        /// Removes the selected entities group by group.
         /// </summary>
         public void DeleteAllSelectedEntities()
         {
@@ -458,7 +463,9 @@ namespace openglFramework
             openings.DeleteSelectedEntities();
             gridpoints.DeleteSelectedEntities();
             gridlines.DeleteSelectedEntities();
+            FEPoints.DeleteSelectedEntities();
             FEQuads.DeleteSelectedEntities();
+            viewEntities.DeleteSelectedEntities();
 
         }
 
@@ -487,7 +494,8 @@ namespace openglFramework
                 gridpoints.entities.Count + 
                 gridlines.entities.Count +
                 FEPoints.entities.Count +
-                FEQuads.entities.Count) ;
+                FEQuads.entities.Count +
+                viewEntities.entities.Count) ;
         }
 
         /// <summary>
@@ -739,6 +747,9 @@ namespace openglFramework
                         ref globalMax[2]);
                 }
 
+                foreach (Entity entity in viewEntities.entities)
+                    entity.BoundingBox(ref globalMin[0], ref globalMin[1], ref globalMin[2], ref globalMax[0], ref globalMax[1], ref globalMax[2]);
+
                 foreach (Entity entity in FEQuads.entities)
                 {
                     entity.BoundingBox(
@@ -881,6 +892,9 @@ namespace openglFramework
             {
                 entity.BoundingRect(ref globalLeft, ref globalBottom, ref globalRight, ref globalTop);
             }
+
+            foreach (EntityStandard entity in viewEntities.entities)
+                entity.BoundingRect(ref globalLeft, ref globalBottom, ref globalRight, ref globalTop);
         }
 
         /// <summary>

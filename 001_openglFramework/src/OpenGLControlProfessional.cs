@@ -731,7 +731,7 @@ namespace openglFramework
                                 // names resolve against the folder of the OBJ file.
                                 string matFileName = ss.Trim().Trim(new char[] {'.', '\\', '/'});
                                 string directoryPath = Path.GetDirectoryName(fileName);
-                                ReadObjMaterial(directoryPath + "\\" + matFileName, materials);
+                                ReadObjMaterial(Path.Combine(directoryPath, matFileName), materials);
                                 break;
                             case 'v':
                                 s = tr.ReadLine();

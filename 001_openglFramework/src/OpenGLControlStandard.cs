@@ -217,7 +217,7 @@ namespace openglFramework
             {
               Xi xi = new Xi(model);
               // Ctrl && Y
-              // Integrate hydrostatics
+              // Open the Xi template editor, which shows itself
               break;
             }
           case Keys.Separator:
@@ -497,7 +497,7 @@ namespace openglFramework
               int current_min_index = 0;
               while (i < point_size)
               {
-                // Alpha holds the entity group number (1 to 17) and RGB holds the entity index, so
+                // Alpha holds the entity group number (1 to 19) and RGB holds the entity index, so
                 // the smallest nonzero group under the cursor wins. Starting at 100 leaves the
                 // result at index 0 and depth 100 when no pixel has alpha below 100, and that
                 // matches no case below, so nothing is toggled.
@@ -552,6 +552,10 @@ namespace openglFramework
                   case 16: temp_entity = (Entity)model.gridpoints.entities[current_min_index]; 
                           temp_entity.Selected = !temp_entity.Selected; break;
                   case 17: temp_entity = (Entity)model.gridlines.entities[current_min_index]; 
+                          temp_entity.Selected = !temp_entity.Selected; break;
+                  case 18: temp_entity = (Entity)model.FEPoints.entities[current_min_index]; 
+                          temp_entity.Selected = !temp_entity.Selected; break;
+                  case 19: temp_entity = (Entity)model.FEQuads.entities[current_min_index]; 
                           temp_entity.Selected = !temp_entity.Selected; break;
 
                 }
@@ -618,6 +622,10 @@ namespace openglFramework
                               temp_entity.Selected = !temp_entity.Selected; break;
                       case 17: temp_entity = (Entity)model.gridlines.entities[current_min_index]; 
                               temp_entity.Selected = !temp_entity.Selected; break;
+                      case 18: temp_entity = (Entity)model.FEPoints.entities[current_min_index]; 
+                              temp_entity.Selected = !temp_entity.Selected; break;
+                      case 19: temp_entity = (Entity)model.FEQuads.entities[current_min_index]; 
+                              temp_entity.Selected = !temp_entity.Selected; break;
 
                     }
                   }
@@ -626,7 +634,7 @@ namespace openglFramework
                   // that covers many pixels in the box is toggled once, not once per pixel.
                   // Without this step an entity covering an even number of pixels would end up
                   // unselected.
-                  int j = i;
+                  int j = i + 4;
                   while (j < point_size)
                   {
                     // Remove all eye values which are the same in picked box

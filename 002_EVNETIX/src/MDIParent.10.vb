@@ -325,6 +325,16 @@ ExitLoop:
 
     End Sub
 
+    ' Mono's grid commits an edit without raising CellParsing, so the typed value is passed on
+    ' from CellEndEdit there.
+    Private Sub dgvTable_CellEndEditMono(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvTable.CellEndEdit
+        If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        Dim cell As DataGridViewCell = dgvTable.Rows(e.RowIndex).Cells(e.ColumnIndex)
+        Dim p As New DataGridViewCellParsingEventArgs(e.RowIndex, e.ColumnIndex, cell.Value, cell.ValueType, cell.InheritedStyle)
+        dgvTable_CellEndEdit(sender, p)
+        If cell.DataGridView IsNot Nothing Then cell.Value = p.Value
+    End Sub
+
     Public Sub CellErrWrite(ByVal ERow As Integer, ByVal ECol As Integer, ByVal ErrText As String)
 
         dgvTable.Rows(ERow).Cells(ECol).Style.BackColor = Color.Red
@@ -436,6 +446,7 @@ ExitLoop:
         Dim iProp As Integer
         With actOpenGL.openGLControl1
             iProp = -1
+            Project.Views(iView).PoiPropID = -1         ' the element property colours and labels
             For Each localProp In Project.Properties
                 iProp = iProp + 1
                 ' iProp counts along with the For Each, so it is the index of localProp, and the
@@ -474,6 +485,7 @@ ExitLoop:
         Dim iProp As Integer
         With actOpenGL.openGLControl1
             iProp = -1
+            Project.Views(iView).PropID = -1            ' an element property would win
             For Each localProp In Project.PoiProperties
                 iProp = iProp + 1
                 Project.Views(iView).PoiPropID = iProp

@@ -242,13 +242,12 @@ ErrHandler:
         If Project.Groups Is Nothing Then Return
 
         actView = Project.Views.Item(iView)
-        ' A view without a group list gets an empty one before indices are added.
-        If actView.elmGroups Is Nothing Then _
+        ' The view shows the groups of the mesh just loaded, and only those.
         actView.elmGroups = New clsEntities
 
-        ' Group indices 0 to Count-1 are stored, not the group objects.
+        ' The group IDs are stored, as elsewhere in elmGroups.
         For iGro = 0 To Project.Groups.Count - 1
-            actView.elmGroups.Add(iGro)
+            actView.elmGroups.Add(Project.Groups.Item(iGro).ID)
         Next
         actView = Nothing
 

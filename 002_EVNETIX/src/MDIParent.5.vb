@@ -85,14 +85,12 @@ Partial Public Class MDIParent
         ' or the file holds the state from the previous save.
         SaveViewSettings()
         SaveViewVisibility()
+        Project.Type = "Ship"
 
         xml_serializer.Serialize(file_stream, Project)
 
         file_stream.Close()
 
-        ' Type is assigned after serialization, so the file written by this call carries whatever
-        ' Type held before it.
-        Project.Type = "Ship"
         Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         IsChanged = False
 
@@ -257,8 +255,9 @@ SaveProjectErr:
 
     End Sub
 
-    Private Sub miFileExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miFileExport.Click
+    Private Sub miFileExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miFileImport.Click, miFileExport.Click
         Application.DoEvents()
+        If sender Is miFileImport Then actOpenGL.openGLControl1.Import() Else actOpenGL.openGLControl1.Export()
     End Sub
 
     Private Sub miFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miFileExit.Click

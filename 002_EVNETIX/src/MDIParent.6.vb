@@ -264,15 +264,15 @@ Partial Public Class MDIParent
         Application.DoEvents()
         AppIsBusy(Cursors.WaitCursor)
         Application.DoEvents()
-        FileName = ExportHullFile()
+        Dim HullFileName As String = ExportHullFile()
         ' An empty name means the save dialog was cancelled, so the busy cursor is reset before
         ' leaving.
-        If FileName = "" Then
+        If HullFileName = "" Then
             AppIsBusy(Cursors.Default)
             Exit Sub
         End If
         Application.DoEvents()
-        Project.HullFiles.ExportHullFile(FileName)
+        Project.HullFiles.ExportHullFile(HullFileName)
         AppIsBusy(Cursors.Default)
     End Sub
 

@@ -11,7 +11,7 @@ Partial Public Class MDIParent
     ''' is late bound, and a sender with any other name only causes the refresh.
     ''' </summary>
     Private Sub SetView(ByVal sender As Object)
-        Dim act As MainForm = modDrawings.actOpenGL
+        Dim act As MainForm = modDrawings.actOpenGL : Console.WriteLine("DBG SetView " & sender.name & " " & act.Text)
         If sender.name = "miVieIsoFront" Or sender.name = "tbbVieIsoFront" Then
             act.openGLControl1.IsoForeView()
         ElseIf sender.name = "miVieIsoBack" Or sender.name = "tbbVieIsoBack" Then
@@ -172,7 +172,7 @@ Partial Public Class MDIParent
                 modProject.iHull = CInt(Val(sbExtract(fgExplorer.SelectedNode.Tag, "/", False)))
                 ' HL tags occur both for hull line files and for HL groups under MESH DATA, so the
                 ' path decides which menu is shown.
-                If element(1) = "HULL LINES" Then
+                If element(0) = "HULL LINES" Then
                     .ContextMenuStrip = ctmHullLineFiles
                 Else
                     .ContextMenuStrip = ctmGroups

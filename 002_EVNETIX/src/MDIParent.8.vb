@@ -385,15 +385,15 @@ Err:
         Dim selID, inx, cnt As Integer
         With fgExplorer
             If .SelectedNode Is Nothing Then Exit Sub
-            actTag = sbExtract(.SelectedNode.Tag, "/", True)
+            actTag = ParseLine(.SelectedNode.Tag, "/")(0)
             selID = Convert.ToInt32(sbExtract(.SelectedNode.Tag, "/", False))
             cnt = -1
-            ' selID counts only groups of the same type, not positions in Project.Groups. With
-            ' types HL, IG, HL, the HL node with index 1 renames item 2.
+            ' An IG tag ends in the group ID; an HL tag counts only groups of its type, so with
+            ' types HL, IG, HL the HL node with index 1 renames item 2.
             For inx = 0 To Project.Groups.Count - 1
                 If actTag = Project.Groups.Item(inx).Type Then
                     cnt += 1
-                    If cnt = selID Then
+                    If If(actTag = "IG", Project.Groups.Item(inx).ID, cnt) = selID Then
                         Dim descript As String = InputBox("Type in new group description.", , "Group-" & cnt.ToString)
                         ' InputBox returns an empty string on Cancel, so Cancel and a blank entry
                         ' both leave the description unchanged.
@@ -417,9 +417,9 @@ Err:
 
         If Project.Groups Is Nothing Then Exit Sub
 
-        ' Here the tag index is used directly as a position in Project.Groups, not counted per
-        ' type.
+        ' The tag index is a position in Project.Groups; an IG tag's is the group ID.
         Dim inx As Integer = Int(sbExtract(fgExplorer.SelectedNode.Tag, "/", False))
+        If ParseLine(fgExplorer.SelectedNode.Tag, "/")(0) = "IG" Then inx = CType(Project.Groups, IList).IndexOf(Project.Groups(inx))
         If inx >= 0 And inx < Project.Groups.Count Then
             ' An empty colour string means the group has no colour yet, so the dialog opens with
             ' its previous colour.
@@ -537,7 +537,7 @@ Err:
 
     End Sub
 
-    Private Sub ctmSMIShoInpForm_Click(sender As Object, e As EventArgs) Handles ctmSMIShoInpForm.Click
+    Private Sub ctmSMIShoInpForm_Click(sender As Object, e As EventArgs) Handles ctmSMIShoInpForm.Click, miMeshInpDatShoInpForm.Click
         ShowSMInput(iSMI)
     End Sub
     Private Sub ShowSMInput(ByVal iSMI As Integer)

@@ -77,7 +77,7 @@ Partial Public Class MDIParent
                                 cbcCol.DropDownWidth = 70
                                 dgvTable.Rows(dgvTable.Rows.Count - 1).Cells(1) = cbcCol
                                 ' The first listed option is the default.
-                                cbcCol.Value = cbcCol.Items(0)                          ' Default
+                                cbcCol.Value = strData(0)                               ' Default (Mono leaves Items empty for a DataSource)
                                 dgvTable.Rows(dgvTable.Rows.Count - 1).Cells(1).Tag = strValues(0)
                             End If
                         Case Else           'numeric type od variable
@@ -313,7 +313,7 @@ Partial Public Class MDIParent
     End Sub
 
     Private Sub ctmSMIExport_Click(ByVal sender As System.Object, _
-                              ByVal e As System.EventArgs) Handles ctmSMIExport.Click
+                              ByVal e As System.EventArgs) Handles ctmSMIExport.Click, miMeshInpDatExport.Click
         Application.DoEvents()
 
         ' An empty name means no file was chosen, and nothing is saved.
@@ -329,12 +329,12 @@ Partial Public Class MDIParent
         ' After an error the message is shown and execution carries on with the next statement.
         On Error GoTo ErrHand
         Application.DoEvents()
-        AppIsBusy(Cursors.WaitCursor)                           ' Give a busy cursor
 
         Dim project As ClsShipProject = modProject.Project
-        tslMDIStatus.Text = "Preparing input data..."           ' Show message
         If project.SMInputFiles Is Nothing Then Exit Sub
         If modProject.iSMI > project.SMInputFiles.Count - 1 Then Exit Sub
+        AppIsBusy(Cursors.WaitCursor)                           ' Give a busy cursor
+        tslMDIStatus.Text = "Preparing input data..."           ' Show message
         Dim SMI As strSMInput = project.SMInputFiles.Item(modProject.iSMI)
         If Dir(SMI.Name) = "" Then
             MsgBox("Can not find " & SMI.Name & ".", MsgBoxStyle.Critical, "EVNETIX Input Error")
@@ -501,12 +501,23 @@ ErrHand:
         ' Each step uses the results of the one before it: loaded mesh, then groups, then element
         ' properties, then explorer and view.
         LoadMeshData(MeshDataFileName)                          ' Load mesh input data
+        ' A mesh not listed yet (Create Mesh, Solver) is listed and its groups shown.
+        Dim bNew As Boolean = True
+        If project.SMOutputFiles Is Nothing Then project.SMOutputFiles = New clsSMOutput
+        For Each SMO As strSMOutput In project.SMOutputFiles
+            If SMO.Name = MeshDataFileName Then bNew = False
+        Next
+        If bNew Then
+            project.SMOutputFiles.AddSMOutputFile(MeshDataFileName)
+            modProject.iSMO = project.SMOutputFiles.Count - 1
+        End If
         tspMDI.Value = 80                                       ' Incrementing...
         tslMDIStatus.Text = "Forming standard element groups..."
         FormStdEleGroups(modProject.iSMO)
         tspMDI.Value = 90                                       ' Incrementing...
         tslMDIStatus.Text = "Evaluating properties..."
         EvalEleProperties()
+        If bNew Then AddGroupsToView()
         FillExplorer()                                          ' Fill explorer nodes
         IsChanged = True                                        ' We changed mesh form program
         tslMDIStatus.Text = "Refreshing active view..."

@@ -33,10 +33,10 @@ Public Class MainForm
         ' Each document window has its own OpenGL context, so it must be made current before
         ' drawing, or the scene goes to another window.
         openGLControl1.MakeRenderingContextCurrent()
-        openGLControl1.DrawScene(1.0F, True)
+        openGLControl1.DrawScene(1.0F, True) : Console.WriteLine("DBG paint " & Me.Text & " " & openGLControl1.rotAngle & " " & openGLControl1.rotAxis.x)
     End Sub
 
-    Private Sub MainForm_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub MainForm_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter, MyBase.Activated
         ' Records this window as the active one; iView then indexes Project.Views for the toolbar
         ' update.
         actOpenGL = Me

@@ -53,7 +53,7 @@ Public Class RunSolForm
         actMDIForm.tspMDI.Value = 70
         Application.DoEvents()
 
-        actMDIForm.ReloadOutputData(sbExtract(prj.SMInputFiles(iSMI).Name, ".") & ".msh")
+        actMDIForm.ReloadOutputData(InputFilePath & IO.Path.DirectorySeparatorChar & InputFileName & ".msh")
 
         AppIsBusy(Cursors.Default)
 

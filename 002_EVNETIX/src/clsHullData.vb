@@ -113,7 +113,7 @@ err_AddHullFileToProject:
         PrintLine(1, Str)
         ' Lines are written in the same order AddHullFile reads them, so an exported file can be
         ' read back.
-        Str = Format(hDta.ELPP, F5) & vbTab & Format(hDta.B, F5) & vbTab & Format(hDta.NSECT, IF0)
+        Str = Format(hDta.ELPP, F5) & vbTab & Format(hDta.B, F5) & vbTab & Format(hDta.Sections.Count, IF0)
         PrintLine(1, Str)
         ' The two header lines are already written, so with no sections the file keeps only the
         ' header and False is returned.
@@ -125,9 +125,8 @@ err_AddHullFileToProject:
         Dim SecPt_i As Integer
         Dim hydSte As strSection
         Dim SecPt As strPoint
-        ' Iterates NSECT, not Sections.Count, so NSECT must not exceed the number of stored
-        ' sections.
-        For section_i = 0 To hDta.NSECT - 1
+        ' Sections inserted or removed in the table count too, so NSECT from the read is not used.
+        For section_i = 0 To hDta.Sections.Count - 1
             hydSte = hDta.Sections.Item(section_i)
             ' X comes from the first point, so every section needs at least one point.
             SecPt = hydSte.SecPts.Item(0)
@@ -135,7 +134,7 @@ err_AddHullFileToProject:
             PrintLine(1, Str)
             For SecPt_i = 0 To hydSte.SecPts.Count - 1
                 SecPt = hydSte.SecPts.Item(SecPt_i)
-                Str = Format(SecPt.Y, F5) & vbTab & Format(SecPt.Z, F5) & vbTab & Format(SecPt.IDKN, IF0)
+                Str = Format(SecPt.Y, F5) & vbTab & Format(SecPt.Z, F5) & vbTab & Format(SecPt.IDKN, IF1)
                 PrintLine(1, Str)
             Next
         Next

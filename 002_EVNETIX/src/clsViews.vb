@@ -66,11 +66,10 @@ Imports EVNETIX.modDrawings
     End Sub
 
     Public Sub RefreshActiveView()
-        ' Without a control or any groups the method returns early, and the previous scene stays
-        ' on screen.
+        ' Without a control or a group list the method returns early. With no groups left (the
+        ' last hull set deleted) the scene is cleared.
         If actOpenGL Is Nothing Then Exit Sub
         If Project.Groups Is Nothing Then Exit Sub
-        If Project.Groups.Count = 0 Then Exit Sub
         actOpenGL.openGLControl1.model.ClearAllEntities()
         actOpenGL.openGLControl1.Invalidate()
         ' Lets the cleared control repaint before the new entities are built.

@@ -129,7 +129,8 @@ L0:
 
     ''' <summary>
     ''' Inserts, before index iPoint, the midpoint of points iPoint-1 and iPoint; X values 2 and 6
-    ''' give 4. An empty list gets one default point instead. An iPoint past the end adds nothing.
+    ''' give 4; before the first point, a copy of it. An empty list gets one default point instead.
+    ''' An iPoint past the end adds nothing.
     ''' </summary>
     Public Sub InsertSectionPoint(iPoint As Integer)
         Dim vSec As strSection = Project.HullFiles.Item(iHull).Sections.Item(iEntity)
@@ -141,13 +142,13 @@ L0:
                 iPt = iPt + 1
                 If iPt = iPoint Then
                     Dim nPt As New strPoint, nP1, nP0 As strPoint
-                    nP0 = vSec.SecPts.Item(iPt - 1)
+                    nP0 = vSec.SecPts.Item(Math.Max(iPt - 1, 0))
                     nP1 = vSec.SecPts.Item(iPt)
                     nPt.X = (nP0.X + nP1.X) / 2
-                    nP0 = vSec.SecPts.Item(iPt - 1)
+                    nP0 = vSec.SecPts.Item(Math.Max(iPt - 1, 0))
                     nP1 = vSec.SecPts.Item(iPt)
                     nPt.Y = (nP0.Y + nP1.Y) / 2
-                    nP0 = vSec.SecPts.Item(iPt - 1)
+                    nP0 = vSec.SecPts.Item(Math.Max(iPt - 1, 0))
                     nP1 = vSec.SecPts.Item(iPt)
                     nPt.Z = (nP0.Z + nP1.Z) / 2
                     secPts.Add(nPt)

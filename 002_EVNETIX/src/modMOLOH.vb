@@ -136,7 +136,7 @@ L1:
                         FirstCoord = True
                     End If
                     If EndNumOfWords = 3 Then           ' only coordinates
-                        Project.Points.AddPt(ArrayItem(1), ArrayItem(2), ArrayItem(3))
+                        Project.Points.AddPt(ArrayItem(0), ArrayItem(1), ArrayItem(2))
                     ElseIf EndNumOfWords = 4 Then                    ' coordinates with ID
                         Project.Points.AddPt(ArrayItem(0), ArrayItem(1), ArrayItem(2), ArrayItem(3))
                     ElseIf EndNumOfWords > 4 Then
@@ -267,38 +267,41 @@ L2:
             'evaluation of minimum and maximum values of coordinate properties
             If Not Project.Points Is Nothing Then
                 Dim it As Integer
+                Dim first As Boolean = True
                 For Each poi As strPoint In Project.Points
                     If Not poi.Properties Is Nothing Then
                         it = -1
                         For Each prop As clsProperty In Project.PoiProperties
                             it += 1
-                            ' Zero in minValue or maxValue is treated as "not yet set", so the
-                            ' next value replaces it. Existing ranges are extended, not reset. For
-                            ' example, values 2.5, 1.0, 4.0 give min 1.0 and max 4.0.
-                            If prop.minValue > poi.Properties(it) Or prop.minValue = 0 Then
+                            ' The first point with values starts each range and later ones extend
+                            ' it. For example, values 2.5, 0.0, 4.0 give min 0.0 and max 4.0.
+                            If prop.minValue > poi.Properties(it) Or first Then
                                 prop.minValue = poi.Properties(it)
                             End If
-                            If prop.maxValue < poi.Properties(it) Or prop.maxValue = 0 Then
+                            If prop.maxValue < poi.Properties(it) Or first Then
                                 prop.maxValue = poi.Properties(it)
                             End If
                         Next
+                        first = False
                     End If
                 Next
             End If
             'evaluation of minimum and maximum values of element properties
             If Not Project.Elements Is Nothing Then
                 Dim it As Integer
+                Dim first As Boolean = True
                 For Each elm As strQuad In Project.Elements
                     it = -1
                     For Each prop As clsProperty In Project.Properties
                         it += 1
-                        If prop.minValue > elm.Properties(it) Or prop.minValue = 0 Then
+                        If prop.minValue > elm.Properties(it) Or first Then
                             prop.minValue = elm.Properties(it)
                         End If
-                        If prop.maxValue < elm.Properties(it) Or prop.maxValue = 0 Then
+                        If prop.maxValue < elm.Properties(it) Or first Then
                             prop.maxValue = elm.Properties(it)
                         End If
                     Next
+                    first = False
                 Next
             End If
         End With

@@ -1,0 +1,93 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' Mesh-generator input decks (.mol): import, export and import again, the side table built from
+''' Templates/mgvini.xml, the input form, and the busy cursor of Create Mesh.
+''' </summary>
+Public Class InputDeckTests
+
+    Private Shared Sub Invoke(ByVal main As MDIParent, ByVal name As String, ParamArray args() As Object)
+        GetType(MDIParent).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, args)
+    End Sub
+
+    ''' <summary>Imports a deck with a bulb fore and aft part as File > Open does; returns its index.</summary>
+    Private Shared Function ImportDeck(ByVal main As MDIParent) As Integer
+        Dim deck As String = Path.Combine(Path.GetTempPath(), "evnetix-deck-" & Guid.NewGuid().ToString("N") & ".mol")
+        File.WriteAllText(deck, String.Join(vbCrLf, "ship.mol", "HULF", "4", "ship.mli", "TYPF", "1", "2.000 1.500",
+            "4.000 0.250", "TYPA", "1", "95.000 3.000", "97.000 4.000", "99.000 5.125", "DRAUGHT", "6.5", "IRREG", "1",
+            "KNUCK", "1", "TRIM", "0.5", "HEEL", "1.25", "STKN", "12.250 2.125", "ABOV", "1", "FLAT", "1", "XOFF", "-3.5",
+            "YOFF", "0.0", "ALFA", "90.0 15.0", "MPAR", "70 12", "ENDM") & vbCrLf)
+        Invoke(main, "ImportInputData", deck)
+        Return modProject.Project.SMInputFiles.Count - 1
+    End Function
+
+    <Fact>
+    Public Sub ExportedDeckImportsAgainWithTheSameValues()
+        Dim main As MDIParent = Program.Main()
+        Dim i As Integer = ImportDeck(main)
+        Dim first As strSMInput = modProject.Project.SMInputFiles(i)
+        Assert.Equal(4, first.IDHF)
+        Assert.Equal(5.125F, first.ZKR)
+        Assert.Equal(12.25F, first.XKN1)
+
+        Dim copy As String = Path.ChangeExtension(first.Name, ".copy.mol")
+        modProject.iSMI = i
+        modMOLOH.SaveSMInputFile(copy)
+        Invoke(main, "ImportInputData", copy)
+
+        Dim again As strSMInput = modProject.Project.SMInputFiles(i + 1)
+        Assert.Equal(copy, again.Name)
+        again.Name = first.Name
+        Assert.Equal(first, again)
+    End Sub
+
+    <Fact>
+    Public Sub SideTableRefusesOutOfRangeEditsAndStoresOthers()
+        Dim main As MDIParent = Program.Main()
+        Dim i As Integer = ImportDeck(main)
+        ' The program reads the template beside its executable.
+        modProject.AppPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
+        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
+            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & i)
+        Invoke(main, "ExplorerDoubleClick")
+        Assert.Equal("6.5", main.dgvTable.Rows(20).Cells(1).Value)
+        Assert.Equal("Column wise format (IDHF=4)", main.dgvTable.Rows(4).Cells(1).Value)
+
+        Dim edit = Sub(row As Integer, text As String)
+                       main.dgvTable.CurrentCell = main.dgvTable.Rows(row).Cells(1)
+                       Assert.True(main.dgvTable.BeginEdit(True))
+                       main.dgvTable.EditingControl.Text = text
+                       Assert.True(main.dgvTable.EndEdit())
+                   End Sub
+        edit(20, "-1")                                   ' draught: x >= 0
+        Assert.Equal("x >= 0", main.dgvTable.Rows(20).Cells(1).ErrorText)
+        Assert.Equal(6.5F, modProject.Project.SMInputFiles(i).T)
+        edit(20, "7.25")
+        Assert.True(String.IsNullOrEmpty(main.dgvTable.Rows(20).Cells(1).ErrorText))
+        Assert.Equal(7.25F, modProject.Project.SMInputFiles(i).T)
+        edit(34, "0")                                    ' elements along each section: x >= 1
+        Assert.Equal(12, modProject.Project.SMInputFiles(i).NTOCZ)
+    End Sub
+
+    <Fact>
+    Public Sub ShowInputFormFromTheMeshMenuFillsTheDecksFields()
+        Dim main As MDIParent = Program.Main()
+        modProject.iSMI = ImportDeck(main)
+        main.miMeshInpDatShoInpForm.PerformClick()
+        Dim form As ShipPojectForm = modProject.actShiProForm
+        Assert.Equal("6.5", form.txtDraught.Text)
+        Assert.Equal(1, form.cmbSAType.SelectedIndex)
+        Assert.Equal("70", form.txtMNLDirect.Text)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CreateMeshWithoutADeckLeavesNoBusyCursor()
+        Dim main As MDIParent = Program.Main()
+        modProject.iSMI = If(modProject.Project.SMInputFiles Is Nothing, 0, modProject.Project.SMInputFiles.Count)
+        Invoke(main, "ctmSMICreMesh_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(Cursors.Default, main.dgvTable.Cursor)
+    End Sub
+
+End Class
