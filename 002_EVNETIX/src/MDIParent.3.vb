@@ -504,7 +504,6 @@ Partial Public Class MDIParent
         Me.miVieIsoBack.Image = CType(resources.GetObject("miVieIsoBack.Image"), System.Drawing.Image)
         Me.miVieIsoBack.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.miVieIsoBack.Name = "miVieIsoBack"
-        Me.miVieIsoBack.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.A), System.Windows.Forms.Keys)
         Me.miVieIsoBack.Size = New System.Drawing.Size(277, 22)
         Me.miVieIsoBack.Text = "From aft part"
         '
@@ -558,7 +557,6 @@ Partial Public Class MDIParent
         Me.miVieBottom.Image = CType(resources.GetObject("miVieBottom.Image"), System.Drawing.Image)
         Me.miVieBottom.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.miVieBottom.Name = "miVieBottom"
-        Me.miVieBottom.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
         Me.miVieBottom.Size = New System.Drawing.Size(277, 22)
         Me.miVieBottom.Text = "Bottom"
         '

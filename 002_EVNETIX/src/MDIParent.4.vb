@@ -64,7 +64,8 @@ Partial Public Class MDIParent
         If Not ShoHideCmd Then
             miShowExplorer_Click(Nothing, Nothing)
         End If
-        actOpenGL.openGLControl1.ZoomFit()
+        ' A project whose views are all closed opens no view window.
+        If actOpenGL IsNot Nothing Then actOpenGL.openGLControl1.ZoomFit()
         ' The window is maximized before tiling, so the tiled views fill the full client area.
         Me.WindowState = FormWindowState.Maximized
         Me.LayoutMdi(MdiLayout.TileHorizontal)
@@ -80,7 +81,8 @@ Partial Public Class MDIParent
         Me.fgExplorer.Dock = DockStyle.Fill
 
         Call FillExplorer()
-
+        ' Opening the file and arranging the windows at start-up leave nothing to save.
+        IsChanged = False
 
     End Sub
     Private Sub InitControls()
@@ -185,7 +187,7 @@ Err_Handler:
         Dim fstProject As FileStream
         Dim serProject As XmlSerializer
 
-        strExtension = sbExtract(FileName, ".", False)
+        strExtension = LCase(sbExtract(FileName, ".", False))
 
         If strExtension = "evnetix" Then
             fstProject = New FileStream(FileName, FileMode.Open, FileAccess.Read)

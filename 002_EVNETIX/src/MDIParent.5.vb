@@ -123,9 +123,7 @@ SaveProjectErr:
         'update visibiitiy
 
         Dim view As clsView
-        ' Declared as MainForm, so every MDI child must be a MainForm or the loop raises an
-        ' InvalidCastException.
-        Dim frm As MainForm
+        Dim frm As Form
         Dim IsVisible As Boolean
 
         For Each view In Project.Views
@@ -164,7 +162,7 @@ SaveProjectErr:
         'create new project
 
         Application.DoEvents()
-        ResetAppWindows()
+        If ResetAppWindows() Then Exit Sub
         NewProject()
 
         ' An empty name makes the next Save show the dialog.
@@ -180,7 +178,7 @@ SaveProjectErr:
         tslMDIStatus.Text = "Loading project, please wait..."
         Application.DoEvents()
 
-        ResetAppWindows()
+        If ResetAppWindows() Then tslMDIStatus.Text = "Idle" : Exit Sub
         NewProject()
 
         ' A menu click always shows the open dialog; a call with no sender reuses a preset
@@ -277,9 +275,8 @@ SaveProjectErr:
         AppIsBusy(System.Windows.Forms.Cursors.WaitCursor)
         Application.DoEvents()
 
-        ' Windows are reset only when there are unsaved changes, and no save prompt is shown
-        ' before the file is loaded.
-        If IsChanged Then ResetAppWindows() : NewProject()
+        If ResetAppWindows() Then AppIsBusy(System.Windows.Forms.Cursors.Default) : Exit Sub
+        NewProject()
 
         FileName = file_name
         OpenProject()
@@ -350,10 +347,14 @@ BeforeCloseErr:
         If iView < 0 Then Exit Sub
         If iView > Project.Views.Count - 1 Then Exit Sub
 
-        ' The view form is deleted while iView still indexes the view that is being removed.
+        ' The view form is deleted while iView still indexes the view that is being removed;
+        ' closing it can make another view active, so its position is kept first.
+        Dim pos As Integer = iView
         DeleteViewForm()
-        Project.Views.RemoveAt(iView)
+        Project.Views.RemoveAt(pos)
         iView = -1
+        ' The view made active when the form closed, if any, is current again.
+        If actOpenGL IsNot Nothing Then iView = CType(Project.Views, IList).IndexOf(Project.Views.Value(actOpenGL.IDView))
         FillExplorer()
 
     End Sub
@@ -361,12 +362,12 @@ BeforeCloseErr:
     Private Sub miVieRename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miVieRename.Click
         If iView < 0 Then Exit Sub
 
-        Dim view As clsView = Project.Views.Value(iView)
+        Dim view As clsView = Project.Views(iView)
         Dim descr As String
 
         descr = InputBox("Type in view name.", "Rename View", view.Description)
         ' An empty reply, which InputBox also returns on Cancel, keeps the old name.
-        If descr <> "" Then Project.Views.Value(iView).Description = descr
+        If descr <> "" Then view.Description = descr
 
         RefreshControls()
         RefreshViewForms()

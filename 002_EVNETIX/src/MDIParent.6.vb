@@ -125,8 +125,7 @@ Partial Public Class MDIParent
         tslMDIStatus.Text = "Idle"
     End Sub
     ''' <summary>
-    ''' ViewID is used both as the position in Project.Views and as the form's IDView. The two must
-    ''' agree for the right view to be shown.
+    ''' ViewID is the position in Project.Views; the form keeps the view's ID in IDView.
     ''' </summary>
     Private Sub ShowOpenGLView(ByVal ViewID As Int32)
         Dim GLForm As MainForm
@@ -148,7 +147,8 @@ Partial Public Class MDIParent
             .openGLControl1.rotHeel = View.rotHeel
             .openGLControl1.rotYaw = View.rotYaw
             .openGLControl1.rotPitch = View.rotPitch
-            .IDView = ViewID
+            .IDView = View.ID
+            .IDActView = View.ID
             iView = ViewID
             ' This is called only after every rotation field is assigned, so the camera is rebuilt
             ' from the stored angles.
@@ -159,7 +159,8 @@ Partial Public Class MDIParent
         ' The DoEvents calls let the new window finish showing and take focus before the active
         ' view is initialised and refreshed.
         Application.DoEvents()
-        GLForm.Focus()
+        ' On a hidden parent (start-up) Focus is skipped: Mono then unmaps the new window.
+        If Visible Then GLForm.Focus()
         ' Focus raises no Enter on a hidden parent (or under Mono), so the view is made active here.
         actOpenGL = GLForm
         Application.DoEvents()
@@ -182,8 +183,8 @@ Partial Public Class MDIParent
             Dim view As clsView
             For Each view In Project.Views
                 If view.IsVisible Then
-                    iView = view.ID
-                    ShowOpenGLView(view.ID)
+                    iView = CType(Project.Views, IList).IndexOf(view)
+                    ShowOpenGLView(iView)
                 End If
                 Application.DoEvents()
             Next view
@@ -194,9 +195,10 @@ Partial Public Class MDIParent
     ''' BeforeClose runs before the child windows close. Afterwards the view list and actOpenGL are
     ''' cleared, so no reference to a closed view remains.
     ''' </summary>
-    Public Sub ResetAppWindows()
-        Dim ActualForm As MainForm
-        BeforeClose(Nothing)
+    Public Function ResetAppWindows() As Boolean
+        Dim ActualForm As Form
+        ' True when the save prompt was cancelled: nothing is reset then.
+        If BeforeClose(Nothing) Then Return True
         For Each ActualForm In MdiChildren
             ActualForm.Close()
         Next ActualForm
@@ -211,7 +213,8 @@ Partial Public Class MDIParent
         Else
             Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         End If
-    End Sub
+        Return False
+    End Function
 #End Region
 
 
@@ -559,12 +562,14 @@ Partial Public Class MDIParent
         Exit Sub
 
     End Sub
-    Private Sub miHelpShowManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miHelpShowManual.Click
+    Private Sub miHelpShowManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miHelpShowManual.Click, tbbHelp.Click
         ' Any failure of Process.Start is shown in a message box instead of being raised, for
         ' example a missing manual or no program for .pdf files.
         On Error GoTo errHandler
         Application.DoEvents()
-        Process.Start(IO.Path.Combine(AppPath, "User's Manual.pdf"))
+        ' Mono's shell execute does not pass a document on to the desktop's opener, so the opener
+        ' (xdg-open) is started with the manual.
+        Process.Start("xdg-open", """" & IO.Path.Combine(AppPath, "User's Manual.pdf") & """")
         Exit Sub
 errHandler:
         MsgBox(Err.Description)

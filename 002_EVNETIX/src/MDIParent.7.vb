@@ -11,7 +11,7 @@ Partial Public Class MDIParent
     ''' is late bound, and a sender with any other name only causes the refresh.
     ''' </summary>
     Private Sub SetView(ByVal sender As Object)
-        Dim act As MainForm = modDrawings.actOpenGL : Console.WriteLine("DBG SetView " & sender.name & " " & act.Text)
+        Dim act As MainForm = modDrawings.actOpenGL
         If sender.name = "miVieIsoFront" Or sender.name = "tbbVieIsoFront" Then
             act.openGLControl1.IsoForeView()
         ElseIf sender.name = "miVieIsoBack" Or sender.name = "tbbVieIsoBack" Then
@@ -31,6 +31,16 @@ Partial Public Class MDIParent
         End If
         act = Nothing
         Me.Refresh()
+    End Sub
+    ''' <summary>
+    ''' Mono invalidates only the direct children on Refresh, so the views in the MDI children
+    ''' are refreshed here as well.
+    ''' </summary>
+    Public Overrides Sub Refresh()
+        MyBase.Refresh()
+        For Each f As Form In MdiChildren
+            f.Refresh()
+        Next
     End Sub
 #End Region
 #Region "Shading"

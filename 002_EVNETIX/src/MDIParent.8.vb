@@ -93,7 +93,7 @@ Partial Public Class MDIParent
                     For Each acForm In OpenGLForms
                         If actFullPath = acForm.Text Then
                             bAlready = True
-                            acForm.Focus()
+                            acForm.Activate()
                             ' The cursor is reset here because Exit Sub skips the reset at the
                             ' end.
                             AppIsBusy(Cursors.Default)
@@ -126,9 +126,11 @@ Partial Public Class MDIParent
                 If Not Project.Views Is Nothing Then
                     If inx < Project.Views.Count Then
                         iView = inx
+                        DeleteViewForm()
                         Project.Views.RemoveAt(inx)
+                        iView = -1
+                        If actOpenGL IsNot Nothing Then iView = CType(Project.Views, IList).IndexOf(Project.Views.Value(actOpenGL.IDView))
                     End If
-                    DeleteViewForm()
                     RefreshControls()
                     RefreshViewForms()
                 End If

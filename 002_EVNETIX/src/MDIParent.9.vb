@@ -461,14 +461,14 @@ ErrHand:
     End Sub
 
     ''' <summary>
-    ''' Closes and removes the first view form whose IDActView equals iView.
+    ''' Closes and removes the first view form whose IDActView is the ID of the view at iView.
     ''' </summary>
     Public Function DeleteViewForm() As Integer
 
         Dim i As Integer = -1
-        For Each actOpenGL In OpenGLForms
+        For Each frm As MainForm In OpenGLForms
             i = i + 1
-            If actOpenGL.IDActView = iView Then
+            If frm.IDActView = modProject.Project.Views(iView).ID Then
                 ' The index runs from 0 in step with the enumeration. Exit For is needed because
                 ' removing an item while a For Each is still running over the collection would
                 ' fail.
@@ -482,8 +482,8 @@ ErrHand:
 
     Public Sub RefreshViewForms()
 
-        For Each actOpenGL In OpenGLForms
-            actOpenGL.Text = modProject.Project.Views.Value(actOpenGL.IDView).Description    ' Show description entry in main windows title
+        For Each frm As MainForm In OpenGLForms
+            frm.Text = modProject.Project.Views.Value(frm.IDView).Description    ' Show description entry in main windows title
         Next
 
     End Sub

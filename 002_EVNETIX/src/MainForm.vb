@@ -33,14 +33,14 @@ Public Class MainForm
         ' Each document window has its own OpenGL context, so it must be made current before
         ' drawing, or the scene goes to another window.
         openGLControl1.MakeRenderingContextCurrent()
-        openGLControl1.DrawScene(1.0F, True) : Console.WriteLine("DBG paint " & Me.Text & " " & openGLControl1.rotAngle & " " & openGLControl1.rotAxis.x)
+        openGLControl1.DrawScene(1.0F, True)
     End Sub
 
     Private Sub MainForm_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter, MyBase.Activated
-        ' Records this window as the active one; iView then indexes Project.Views for the toolbar
-        ' update.
+        ' Records this window as the active one; iView is then the position in Project.Views of
+        ' the view whose ID is IDView.
         actOpenGL = Me
-        iView = actOpenGL.IDView
+        iView = CType(Project.Views, IList).IndexOf(Project.Views.Value(IDView))
 
         ' Assumes this window is hosted in an MDIParent.
         Dim _mdiParent As MDIParent = Me.ParentForm
@@ -58,6 +58,8 @@ Public Class MainForm
         Me.SaveSettings(False)
         Application.DoEvents()
         OpenGLForms.Remove(Me)
+        ' Mono makes no other view active when a view closes, so the last one opened is.
+        If actOpenGL Is Me And OpenGLForms.Count > 0 Then CType(OpenGLForms(OpenGLForms.Count - 1), MainForm).MainForm_Enter(Nothing, Nothing)
 
         ' Renew Explorer Tree ...
         Dim _mdiParent As MDIParent = Me.ParentForm

@@ -149,7 +149,11 @@ Public Class ShipPojectForm
 
         ' HullFiles is created on the first browse.
         If Project.HullFiles Is Nothing Then Project.HullFiles = New clsHullFile
-        Project.HullFiles.AddHullFile(Me.txtHFName.Text)
+        ' A file read is listed as an import is: with its HL group, under HULL LINES.
+        If Project.HullFiles.AddHullFile(Me.txtHFName.Text) Then
+            FormStdHullGroups(Project.HullFiles.Count - 1)
+            actMDIForm.FillExplorer()
+        End If
 
     End Sub
 

@@ -11,7 +11,7 @@ Public Module Program
     Private _main As MDIParent
     ''' <summary>The views and view windows right after start-up, before any test changed them.</summary>
     Public StartViews As New List(Of String)
-    Public StartWindows As New List(Of MainForm)
+    Public StartWindows As New List(Of String)
 
     Public Function Main() As MDIParent
         If _main Is Nothing Then
@@ -25,8 +25,9 @@ Public Module Program
             For Each v As clsView In modProject.Project.Views
                 StartViews.Add(v.Description)
             Next
-            For Each f As Form In _main.MdiChildren
-                StartWindows.Add(f)
+            ' Each view window by its title, and whether its 3-D control has its GL window.
+            For Each f As MainForm In _main.MdiChildren
+                StartWindows.Add(f.Text & " " & f.openGLControl1.IsHandleCreated)
             Next
         End If
         Return _main

@@ -5,9 +5,7 @@ Public Class StartupTests
         Dim main As MDIParent = Program.Main()
         Assert.True(main.Visible)
         Assert.Equal("View-1", Assert.Single(Program.StartViews))
-        Dim view As MainForm = Assert.Single(Program.StartWindows)
-        Assert.Equal("View-1", view.Text)
-        Assert.True(view.openGLControl1.IsHandleCreated)
+        Assert.Equal("View-1 True", Assert.Single(Program.StartWindows))
     End Sub
 
 End Class

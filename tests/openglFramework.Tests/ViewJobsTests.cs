@@ -306,6 +306,23 @@ namespace openglFramework.Tests
         }
 
         [Fact]
+        public void TextDrawsInEveryViewWhateverItsModelIndex()
+        {
+            // Each view's model takes the next index and its display-list block; a block on the
+            // font lists would wipe the text from every view after it.
+            for (int i = 0; i < 32; i++)
+                WithView(120, 60, view =>
+                {
+                    Views.AddPanel(view, Color.White);
+                    view.BackgroundMode = OpenGLControl.backgroundType.None;
+                    view.labels.Add(Activator.CreateInstance(typeof(Labels.TextOnly).Assembly.GetType("openglFramework.Labels.LeaderAndText"),
+                                                             Any, null, new object[] { 5f, 5f, 0f, "MMMM", 20 }, null));
+                    view.ShowLabels = true;
+                    Assert.True(Count(Frame(view), Color.Black) > 30);
+                });
+        }
+
+        [Fact]
         public void BackFaceCullingHidesAPanelSeenFromBehind()
         {
             WithView(200, 200, view =>
