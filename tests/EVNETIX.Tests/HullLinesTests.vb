@@ -1,14 +1,9 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' Hull lines (.mli): import, show, edit, export, new, delete, the table menu and the sketch tool.
 ''' </summary>
 Public Class HullLinesTests
-
-    Private Shared Sub Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object)
-        target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
-    End Sub
 
     ''' <summary>File > New, then imports a hand-made set of three sections (3, 4 and 2 points).</summary>
     Private Shared Function NewProjectWithHull(ByVal main As MDIParent) As String

@@ -1,15 +1,10 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' Mesh-generator input decks (.mol): import, export and import again, the side table built from
 ''' Templates/mgvini.xml, the input form, and the busy cursor of Create Mesh.
 ''' </summary>
 Public Class InputDeckTests
-
-    Private Shared Sub Invoke(ByVal main As MDIParent, ByVal name As String, ParamArray args() As Object)
-        GetType(MDIParent).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, args)
-    End Sub
 
     ''' <summary>Imports a deck with a bulb fore and aft part as File > Open does; returns its index.</summary>
     Private Shared Function ImportDeck(ByVal main As MDIParent) As Integer

@@ -7,10 +7,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class MeshTests
 
-    Private Shared Sub Invoke(ByVal main As MDIParent, ByVal name As String, ParamArray args() As Object)
-        GetType(MDIParent).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(main, args)
-    End Sub
-
     ''' <summary>A hull-lines file of three sections and a deck naming it, in a new folder.</summary>
     Private Shared Function WriteDeck() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "evnetix-mesh-" & Guid.NewGuid().ToString("N"))

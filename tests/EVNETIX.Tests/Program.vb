@@ -33,6 +33,11 @@ Public Module Program
         Return _main
     End Function
 
+    ''' <summary>Calls a method of the program by name, private handlers included.</summary>
+    Public Sub Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object)
+        target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+    End Sub
+
     Public Sub Pump()
         For i As Integer = 1 To 10
             Application.DoEvents()

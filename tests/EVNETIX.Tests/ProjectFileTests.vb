@@ -1,15 +1,10 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' Project files: File > New, Save and Open of an .evnetix project through the program's own
 ''' handlers; a recent-file entry and File > New replace the open windows.
 ''' </summary>
 Public Class ProjectFileTests
-
-    Private Shared Sub Invoke(ByVal main As MDIParent, ByVal name As String, ParamArray args() As Object)
-        GetType(MDIParent).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(main, args)
-    End Sub
 
     ''' <summary>The sample hull lines, input deck and mesh, written to a new folder.</summary>
     Private Shared Function WriteSamples() As String
