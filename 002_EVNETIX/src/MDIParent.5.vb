@@ -354,7 +354,7 @@ BeforeCloseErr:
         Project.Views.RemoveAt(pos)
         iView = -1
         ' The view made active when the form closed, if any, is current again.
-        If actOpenGL IsNot Nothing Then iView = CType(Project.Views, IList).IndexOf(Project.Views.Value(actOpenGL.IDView))
+        If actOpenGL IsNot Nothing Then iView = actOpenGL.ViewPosition()
         FillExplorer()
 
     End Sub

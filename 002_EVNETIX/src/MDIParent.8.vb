@@ -129,7 +129,7 @@ Partial Public Class MDIParent
                         DeleteViewForm()
                         Project.Views.RemoveAt(inx)
                         iView = -1
-                        If actOpenGL IsNot Nothing Then iView = CType(Project.Views, IList).IndexOf(Project.Views.Value(actOpenGL.IDView))
+                        If actOpenGL IsNot Nothing Then iView = actOpenGL.ViewPosition()
                     End If
                     RefreshControls()
                     RefreshViewForms()

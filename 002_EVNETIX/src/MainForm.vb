@@ -40,7 +40,7 @@ Public Class MainForm
         ' Records this window as the active one; iView is then the position in Project.Views of
         ' the view whose ID is IDView.
         actOpenGL = Me
-        iView = CType(Project.Views, IList).IndexOf(Project.Views.Value(IDView))
+        iView = ViewPosition()
 
         ' Assumes this window is hosted in an MDIParent.
         Dim _mdiParent As MDIParent = Me.ParentForm
@@ -67,6 +67,11 @@ Public Class MainForm
     End Sub
 
     ' Methods ...
+    ''' <summary>Position in Project.Views of the view this window shows (IDView is its ID).</summary>
+    Public Function ViewPosition() As Integer
+        Return CType(Project.Views, IList).IndexOf(Project.Views.Value(IDView))
+    End Function
+
     Public Sub SaveSettings(ByVal IsVisible As Boolean)
         ' With no views loaded, nothing is stored.
         If Project.Views IsNot Nothing Then
