@@ -29,6 +29,7 @@ Public Class MruList
         m_FileNames.Insert(0, file_name)
         If m_FileNames.Count > m_NumFiles Then m_FileNames.RemoveRange(m_NumFiles, m_FileNames.Count - m_NumFiles)
         Try
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(m_ListFile))
             IO.File.WriteAllLines(m_ListFile, m_FileNames.ToArray)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "MruList")
