@@ -206,6 +206,7 @@ Partial Public Class MDIParent
 
 
         actOpenGL = Nothing
+        iView = -1
         ' An empty FileName gives the plain title. Otherwise the title uses sbExtract on the
         ' project file name.
         If FileName = "" Then
