@@ -189,8 +189,10 @@ SaveProjectErr:
         Application.DoEvents()
 
         ' An empty name means the dialog was cancelled; the workspace has already been reset, so
-        ' it stays empty.
+        ' it is left as File > New leaves it: no file name and a first view.
         If FileName = "" Then
+            Me.Text = "EVNETIX - Ship Mesh Generation and Visualization"
+            CreateNewView()
             AppIsBusy(System.Windows.Forms.Cursors.Default)
             tslMDIStatus.Text = "Idle"
             Exit Sub

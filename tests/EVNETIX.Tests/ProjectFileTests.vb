@@ -46,6 +46,19 @@ Public Class ProjectFileTests
         Return main.MdiChildren.Select(Function(f) f.Text).OrderBy(Function(s) s).ToArray()
     End Function
 
+    ''' <summary>While the returned timer runs, each modal window (a file dialog, a message box) is
+    ''' closed as soon as it shows, as its Cancel button would.</summary>
+    Private Shared Function CloseModalWindows() As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal).ToArray()
+                                   f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
     <Fact>
     Public Sub SavedProjectOpensWithItsViewsHullLinesDeckAndMesh()
         Dim main As MDIParent = Program.Main()
@@ -95,6 +108,25 @@ Public Class ProjectFileTests
         Invoke(main, "miFileNew_Click", Nothing, EventArgs.Empty)
 
         Assert.Equal(New String() {"View-1"}, WindowTitles(main))
+    End Sub
+
+    <Fact>
+    Public Sub CancelledOpenLeavesAnEmptyProjectWithAFirstView()
+        Dim main As MDIParent = Program.Main()
+        SaveSampleProject(main, "ship.evnetix")
+
+        Using CloseModalWindows()
+            Invoke(main, "miOpenReport_Click", main.miFileOpen, EventArgs.Empty)
+        End Using
+
+        Assert.Equal("", modProject.FileName)
+        Assert.Equal("EVNETIX - Ship Mesh Generation and Visualization", main.Text)
+        Assert.Null(modProject.Project.SMOutputFiles)
+        Assert.Equal("View-1", Assert.Single(modProject.Project.Views.Cast(Of clsView)()).Description)
+        Assert.Equal(New String() {"View-1"}, WindowTitles(main))
+        ' The explorer lists that view alone and no mesh.
+        Assert.Equal("View-1", Assert.Single(main.fgExplorer.Nodes(0).Nodes.Cast(Of TreeNode)()).Text)
+        Assert.Empty(main.fgExplorer.Nodes(3).Nodes)
     End Sub
 
 End Class
