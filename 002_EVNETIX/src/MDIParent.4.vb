@@ -190,14 +190,17 @@ Err_Handler:
         strExtension = LCase(sbExtract(FileName, ".", False))
 
         If strExtension = "evnetix" Then
+            On Error GoTo ReadErr
             fstProject = New FileStream(FileName, FileMode.Open, FileAccess.Read)
             serProject = New XmlSerializer(GetType(clsShipProject))
             Project = CType(serProject.Deserialize(fstProject), clsShipProject)
-            ' If Deserialize fails, Resume Next lands here, so the stream is still closed. The
+            ' If the read fails, ReadErr resumes here, so the stream is still closed. The
             ' Nothing check covers a failed FileStream constructor.
+ReadDone:
             If Not fstProject Is Nothing Then
                 fstProject.Close()
             End If
+            On Error GoTo ErrHandler
         ElseIf strExtension = "osp" Then
 
         ElseIf strExtension = "msh" Then
@@ -209,12 +212,12 @@ Err_Handler:
             ' Import Input data (v5.x and higher)
             ImportInputData(FileName)
         End If
-        ' Only evnetix and osp files become the project file name and an MRU entry. Imported mesh,
-        ' hull line and input files clear FileName instead.
+        ' Only evnetix and osp files that were read become the project file name and an MRU entry.
+        ' Imported mesh, hull line and input files clear FileName instead.
         If Not (strExtension = "evnetix") And Not (strExtension = "osp") Then
             FileName = ""
             ShoHideCmd = False
-        Else
+        ElseIf FileName <> "" Then
             m_MruList.Add(FileName)
             Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         End If
@@ -235,6 +238,12 @@ ErrHandler:
         ' Resume Next continues with the statement after the failing one, so the controls and
         ' views are still refreshed after an error.
         Resume Next
+ReadErr:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "OpenProject")
+        ' A project file that cannot be read leaves the new, empty project unnamed.
+        FileName = ""
+        Me.Text = "EVNETIX - Ship Mesh Generation and Visualization"
+        Resume ReadDone
     End Sub
     Private Sub AddGroupsToView()
 

@@ -129,4 +129,18 @@ Public Class ProjectFileTests
         Assert.Empty(main.fgExplorer.Nodes(3).Nodes)
     End Sub
 
+    <Fact>
+    Public Sub FailedOpenLeavesTheProjectUnnamed()
+        Dim main As MDIParent = Program.Main()
+        Dim file As String = SaveSampleProject(main, "ship.evnetix")
+        IO.File.WriteAllText(file, "not a project")
+
+        Using CloseModalWindows()
+            Invoke(main, "miOpenReport_Click", Nothing, EventArgs.Empty)
+        End Using
+
+        Assert.Equal("", modProject.FileName)
+        Assert.Equal("EVNETIX - Ship Mesh Generation and Visualization", main.Text)
+    End Sub
+
 End Class
