@@ -217,6 +217,7 @@ ReadDone:
         If Not (strExtension = "evnetix") And Not (strExtension = "osp") Then
             FileName = ""
             ShoHideCmd = False
+            Me.Text = "EVNETIX - Ship Mesh Generation and Visualization"
         ElseIf FileName <> "" Then
             m_MruList.Add(FileName)
             Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)

@@ -167,6 +167,7 @@ SaveProjectErr:
 
         ' An empty name makes the next Save show the dialog.
         FileName = ""
+        Me.Text = "EVNETIX - Ship Mesh Generation and Visualization"
         CreateNewView()
         Application.DoEvents()
 
@@ -242,6 +243,7 @@ SaveProjectErr:
         FileName = SaveProjectDialog()
 
         If FileName = "" Then
+            Me.Text = "EVNETIX - Ship Mesh Generation and Visualization"
             AppIsBusy(System.Windows.Forms.Cursors.Default)
             tslMDIStatus.Text = "Idle"
             Exit Sub
