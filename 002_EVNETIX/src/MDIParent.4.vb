@@ -194,6 +194,8 @@ Err_Handler:
             fstProject = New FileStream(FileName, FileMode.Open, FileAccess.Read)
             serProject = New XmlSerializer(GetType(clsShipProject))
             Project = CType(serProject.Deserialize(fstProject), clsShipProject)
+            ' The project's last mesh gets its groups in the explorer, as after a mesh import.
+            If Not Project.SMOutputFiles Is Nothing Then iSMO = Project.SMOutputFiles.Count - 1
             ' If the read fails, ReadErr resumes here, so the stream is still closed. The
             ' Nothing check covers a failed FileStream constructor.
 ReadDone:
