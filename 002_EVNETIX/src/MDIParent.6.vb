@@ -339,8 +339,11 @@ Partial Public Class MDIParent
         iSMO = Project.SMOutputFiles.Count - 1
         FormStdEleGroups(Project.SMOutputFiles.Count - 1)
         EvalEleProperties()
+        ' As for a new mesh in ReloadOutputData; OpenProject shows it once its views are open.
+        If actOpenGL IsNot Nothing Then AddGroupsToView()
         FillExplorer()
         IsChanged = True
+        Project.Views.RefreshActiveView()
     End Sub
 
     Private Sub miFilImpMeshData_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miMeshOutDatImport.Click
