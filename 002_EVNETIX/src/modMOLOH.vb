@@ -36,6 +36,9 @@ Module modMOLOH
         Project.Elements = New clsElement
         Project.Properties = New clsProperties
         Project.PoiProperties = New clsProperties
+        For Each v As clsView In Project.Views      ' no view keeps an index into the old lists
+            v.PropID = -1 : v.PoiPropID = -1
+        Next
         Project.Groups = New clsGroups
 
         'open file for input
