@@ -504,8 +504,8 @@ ErrHand:
         ' A mesh not listed yet (Create Mesh, Solver) is listed and its groups shown.
         Dim bNew As Boolean = True
         If project.SMOutputFiles Is Nothing Then project.SMOutputFiles = New clsSMOutput
-        For Each SMO As strSMOutput In project.SMOutputFiles
-            If SMO.Name = MeshDataFileName Then bNew = False
+        For i As Integer = 0 To project.SMOutputFiles.Count - 1
+            If project.SMOutputFiles(i).Name = MeshDataFileName Then bNew = False : modProject.iSMO = i
         Next
         If bNew Then
             project.SMOutputFiles.AddSMOutputFile(MeshDataFileName)
