@@ -134,20 +134,17 @@ Error_Handler:
                         End If
                     Next iProps
 
-                    ' A non-empty legend range on the view overrides the property's own minValue
-                    ' and maxValue.
-                    If modProject.Project.Views.Item(iView).legMinMax <> "" Then
-                        Dim minMax() As String
+                    ' A legend range of three fields on the view overrides the property's own
+                    ' minValue and maxValue.
+                    Dim minMax() As String = ParseLine(modProject.Project.Views.Item(iView).legMinMax, " ")
+                    If minMax.Length >= 3 Then
                         ' Field 1 of the legend string is the ramp start and field 2 its end;
                         ' field 0 is not read.
-                        minMax = ParseLine(modProject.Project.Views.Item(iView).legMinMax, " ")
-                        If minMax.Length >= 2 Then
-                            proGrid = System.Math.Abs(Val(minMax(2)) - Val(minMax(1)))
-                            ' Maps the value onto 0..4 across the legend span, e.g. fields 10 and
-                            ' 30 with value 25 give 15 / 20 * 4 = 3; Abs folds values below the
-                            ' start back up the ramp.
-                            actWert = System.Math.Abs(actQuad.Properties(iPropID - iPoints) - Val(minMax(1))) / proGrid * (4)
-                        End If
+                        proGrid = System.Math.Abs(Val(minMax(2)) - Val(minMax(1)))
+                        ' Maps the value onto 0..4 across the legend span, e.g. fields 10 and
+                        ' 30 with value 25 give 15 / 20 * 4 = 3; values outside the span take
+                        ' the end colour on their side.
+                        actWert = System.Math.Min(System.Math.Max(actQuad.Properties(iPropID - iPoints) - Val(minMax(1)), 0) / proGrid * (4), 4)
                     Else
                         With modProject.Project.Properties.Item(iPropID)
                             proGrid = System.Math.Abs(.maxValue - .minValue)
@@ -235,15 +232,12 @@ Error_Handler:
 
                         End Select
 
-                        If modProject.Project.Views.Item(iView).legMinMax <> "" Then
-                            Dim minMax() As String
-                            minMax = ParseLine(modProject.Project.Views.Item(iView).legMinMax, " ")
-                            If minMax.Length >= 2 Then
-                                proGrid = System.Math.Abs(Val(minMax(2)) - Val(minMax(1)))
-                                ' Same 0..4 ramp as the element branch, but evaluated per corner,
-                                ' so each corner gets its own colour.
-                                actWert = System.Math.Abs(actPoint.Properties(iPoiPropID) - Val(minMax(1))) / proGrid * (4)
-                            End If
+                        Dim minMax() As String = ParseLine(modProject.Project.Views.Item(iView).legMinMax, " ")
+                        If minMax.Length >= 3 Then
+                            proGrid = System.Math.Abs(Val(minMax(2)) - Val(minMax(1)))
+                            ' Same 0..4 ramp as the element branch, but evaluated per corner,
+                            ' so each corner gets its own colour.
+                            actWert = System.Math.Min(System.Math.Max(actPoint.Properties(iPoiPropID) - Val(minMax(1)), 0) / proGrid * (4), 4)
                         Else
                             With modProject.Project.PoiProperties.Item(iPoiPropID)
                                 proGrid = System.Math.Abs(.maxValue - .minValue)

@@ -63,20 +63,38 @@ Public Class MeshTests
         Assert.Equal(6, modProject.Project.Elements.Count)
     End Sub
 
+    ''' <summary>A mesh file of four points and the given panel lines.</summary>
+    Private Shared Function WriteMesh(ByVal ParamArray panels() As String) As String
+        Dim msh As String = Path.Combine(Path.GetTempPath(), "evnetix-mesh-" & Guid.NewGuid().ToString("N") & ".msh")
+        File.WriteAllText(msh, String.Join(vbCrLf, "COORDINATES", "1 0 0 0", "2 1 0 0", "3 1 1 0", "4 0 1 0", "ENDCOORDINATES",
+            "PANELS", String.Join(vbCrLf, panels), "ENDPANELS") & vbCrLf)
+        Return msh
+    End Function
+
+    ''' <summary>Loads the mesh and colours the view by its first element property with the given legend range.</summary>
+    Private Shared Function PropertyColours(ByVal main As MDIParent, ByVal msh As String, ByVal legend As String) As Integer()
+        main.ReloadOutputData(msh)
+        modProject.Project.Views(modDrawings.iView).legMinMax = legend
+        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes(3).Nodes(modProject.iSMO).Nodes(2).Nodes(0)    ' MESH DATA > mesh > ELEMENT PROPERTIES > first
+        Invoke(main, "ctmExpSetVieProperty_Click", Nothing, EventArgs.Empty)
+        Return modDrawings.actOpenGL.openGLControl1.model.panels.entities.Cast(Of openglFramework.Standard.Entity)().Select(Function(q) q.Color.ToArgb()).ToArray()
+    End Function
+
     <Fact>
     Public Sub ElementPropertyColoursRunBlueToRedOverItsRange()
         Dim main As MDIParent = Program.Main()
-        Dim msh As String = Path.Combine(Path.GetTempPath(), "evnetix-ramp-" & Guid.NewGuid().ToString("N") & ".msh")
-        File.WriteAllText(msh, String.Join(vbCrLf, "COORDINATES", "1 0 0 0", "2 1 0 0", "3 1 1 0", "4 0 1 0", "ENDCOORDINATES",
-            "PANELS", "1 1 2 3 4 0 0", "2 1 2 3 4 0 1", "3 1 2 3 4 0 2", "ENDPANELS") & vbCrLf)
-        main.ReloadOutputData(msh)                                          ' values 0, 1, 2: 0 starts the range
-        modProject.Project.Views(modDrawings.iView).legMinMax = ""
-        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes(3).Nodes(modProject.iSMO).Nodes(2).Nodes(0)    ' MESH DATA > mesh > ELEMENT PROPERTIES > first
+        Dim msh As String = WriteMesh("1 1 2 3 4 0 0", "2 1 2 3 4 0 1", "3 1 2 3 4 0 2")    ' values 0, 1, 2: 0 starts the range
+        Assert.Equal(New Integer() {&HFF0000FF, &HFF0000FF, &HFF00FF00, &HFF00FF00, &HFFFF0000, &HFFFF0000}, PropertyColours(main, msh, ""))
+    End Sub
 
-        Invoke(main, "ctmExpSetVieProperty_Click", Nothing, EventArgs.Empty)
-
-        Dim colours = modDrawings.actOpenGL.openGLControl1.model.panels.entities.Cast(Of openglFramework.Standard.Entity)().Select(Function(q) q.Color.ToArgb()).ToArray()
-        Assert.Equal(New Integer() {&HFF0000FF, &HFF0000FF, &HFF00FF00, &HFF00FF00, &HFFFF0000, &HFFFF0000}, colours)
+    <Fact>
+    Public Sub LegendRangeOfThreeFieldsSetsTheRampAndEndsBeyondIt()
+        Dim main As MDIParent = Program.Main()
+        Dim msh As String = WriteMesh("1 1 2 3 4 0 1", "2 1 2 3 4 0 2.25", "3 1 2 3 4 0 4")
+        ' 1 lies below 2..3 and 4 above it; 2.25 is a quarter up the ramp.
+        Assert.Equal(New Integer() {&HFF0000FF, &HFF0000FF, &HFF00FFFF, &HFF00FFFF, &HFFFF0000, &HFFFF0000}, PropertyColours(main, msh, "Press 2 3"))
+        ' A two-word entry is no range: the property's own range 1..4 applies.
+        Assert.Equal(New Integer() {&HFF0000FF, &HFF0000FF, &HFF00FF55, &HFF00FF55, &HFFFF0000, &HFFFF0000}, PropertyColours(main, msh, "Press 2.0"))
     End Sub
 
 End Class
