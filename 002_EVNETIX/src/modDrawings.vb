@@ -320,9 +320,9 @@ Error_Handler:
                 '   Abholen der Eigenschaften
                 For Each actGroup In modProject.Project.Groups
 
-                    ' Every group is scanned, so with repeated IDs the last match wins; with no
-                    ' match both colours stay at the default Color value.
-                    If actQuad.IDGroup = actGroup.ID Then
+                    ' Panels match IG groups only (an HL group shares ID 0); with no match both
+                    ' colours stay at the default Color value.
+                    If actQuad.IDGroup = actGroup.ID And actGroup.Type = "IG" Then
 
                         actPointColor = RGBStringToColor(actGroup.elmColor)
                         actEdgeColor = RGBStringToColor(actGroup.edgColor)

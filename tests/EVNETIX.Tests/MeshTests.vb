@@ -97,4 +97,15 @@ Public Class MeshTests
         Assert.Equal(New Integer() {&HFF0000FF, &HFF0000FF, &HFF00FF55, &HFF00FF55, &HFFFF0000, &HFFFF0000}, PropertyColours(main, msh, "Press 2.0"))
     End Sub
 
+    <Fact>
+    Public Sub GroupColoursComeFromMeshGroupsNotFromAHullLinesGroupOfTheSameID()
+        Dim main As MDIParent = Program.Main()
+        main.ReloadOutputData(WriteMesh("1 1 2 3 4 0"))
+        Invoke(main, "ImportHullLines", Path.Combine(Path.GetDirectoryName(WriteDeck()), "ship.mli"))     ' its HL group has ID 0 too
+        modProject.Project.Views(modDrawings.iView).ColorMode = "Groups"
+        modProject.Project.Views.RefreshActiveView()
+        Dim colours = modDrawings.actOpenGL.openGLControl1.model.panels.entities.Cast(Of openglFramework.Standard.Entity)().Select(Function(q) q.Color.ToArgb())
+        Assert.Equal(New Integer() {&HFFFFFF00, &HFFFFFF00}, colours.ToArray())                           ' group 0's yellow
+    End Sub
+
 End Class
