@@ -449,13 +449,13 @@ Partial Public Class MDIParent
 #Region "Options"
     Private Sub miOptBackground_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miOptColAndLines.Click, tbbBackgroung.Click
         Application.DoEvents()
-        ' InterMode is false only while the dialog is constructed. It is set back to true before
-        ' FillData and ShowDialog.
+        ' InterMode is false while the dialog is constructed and filled, so opening it writes
+        ' nothing into the view. It is set back to true before ShowDialog.
         InterMode = False
         Dim sform As New ColorsWeightsForm()
-        InterMode = True
         With sform
             .FillData()
+            InterMode = True
             .ShowDialog()
         End With
 
