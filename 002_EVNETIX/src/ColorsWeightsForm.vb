@@ -154,12 +154,10 @@ Public Class ColorsWeightsForm
                 End If
                 .entColSelection = bvbColors.ColorToRGBString(butGenColSelection.BackColor)
                 .entColEdges = bvbColors.ColorToRGBString(butGenColEdges.BackColor)
-                ' When this runs, only the selection and edge colors have been stored. The node,
-                ' hull-line and panel colors are stored afterwards, before RefreshActiveView.
-                Project.Views.InitilizeActiveView()
                 .entColNodes = bvbColors.ColorToRGBString(butEntColNodes.BackColor)
                 .entColHulLines = bvbColors.ColorToRGBString(butEntColHulLines.BackColor)
                 .entColPanels = bvbColors.ColorToRGBString(butEntColPanels.BackColor)
+                Project.Views.InitilizeActiveView()
                 Project.Views.RefreshActiveView()
                 IsChanged = True
             End With
