@@ -53,7 +53,7 @@ Public Class RunSolForm
         actMDIForm.tspMDI.Value = 70
         Application.DoEvents()
 
-        actMDIForm.ReloadOutputData(InputFilePath & IO.Path.DirectorySeparatorChar & InputFileName & ".msh")
+        actMDIForm.ReloadOutputData(InputFilePath & IO.Path.DirectorySeparatorChar & sbExtract(sbExtract(strInpFiles, ";", 1, True), ".") & ".msh")
 
         AppIsBusy(Cursors.Default)
 

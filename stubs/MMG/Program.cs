@@ -3,6 +3,8 @@
 // names, and writes <base>.msh: NLONG panels lengthwise and NTOCZ round each section, the sections
 // resampled by arc length and interpolated in X. No hydrodynamics: the groups are the aft, middle
 // and fore thirds, the panel property is its area and the point property its depth below DRAUGHT.
+// MMG <a.mol;b.mol;c> (Solver with several decks: the caller drops only the last name's extension)
+// meshes a, b and c in turn.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -21,7 +23,17 @@ static class Program
     static int Main(string[] args)
     {
         if (args.Length < 1) { Console.WriteLine("MMG: usage MMG <input file name without extension>"); return 1; }
-        string deck = args[0] + ".mol";
+        string[] names = args[0].Split(';');
+        int rc = 0;
+        for (int i = 0; i < names.Length; i++)
+            rc |= Mesh(i < names.Length - 1 ? Path.ChangeExtension(names[i], null) : names[i]);
+        return rc;
+    }
+
+    // Meshes the deck <name>.mol into <name>.msh.
+    static int Mesh(string name)
+    {
+        string deck = name + ".mol";
         if (!File.Exists(deck)) { Console.WriteLine("MMG: cannot find input file " + Path.GetFullPath(deck)); return 1; }
 
         // Deck (.mol): first line is a name; then keywords, each followed by its value lines.
@@ -85,7 +97,7 @@ static class Program
                 nodes.Add(new[] { x, ss[k][j][0] + t * (ss[k + 1][j][0] - ss[k][j][0]), ss[k][j][1] + t * (ss[k + 1][j][1] - ss[k][j][1]) });
         }
 
-        string mesh = args[0] + ".msh";
+        string mesh = name + ".msh";
         using (var w = new StreamWriter(mesh))
         {
             w.WriteLine("COORDINATES");

@@ -1,9 +1,9 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' Mesh generation and meshes: Create Mesh on an input deck (deck written, MMG.EXE run through
-''' cmd, mesh loaded and shown), Mesh > Solver on a checked deck, and the colour ramp of a property.
+''' cmd, mesh loaded and shown), Mesh > Solver on one checked deck and on two, and the colour ramp
+''' of a property.
 ''' </summary>
 Public Class MeshTests
 
@@ -52,15 +52,38 @@ Public Class MeshTests
         modProject.iSMI = modProject.Project.SMInputFiles.Count - 2      ' the checked deck is another one
         modProject.SolverPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
 
+        RunSolver(1)
+
+        Assert.Equal(6, modProject.Project.Elements.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SolverMeshesEveryCheckedDeckAndLoadsTheFirst()
+        Dim main As MDIParent = Program.Main()
+        Dim deck As String = WriteDeck()
+        Dim coarse As String = Path.Combine(Path.GetDirectoryName(deck), "coarse.mol")
+        File.WriteAllText(coarse, File.ReadAllText(deck).Replace("6 4", "3 2"))
+        modMOLOH.LoadSMInputFile(coarse)
+        modMOLOH.LoadSMInputFile(deck)
+        modProject.SolverPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
+
+        RunSolver(2, 1)
+
+        Assert.Contains("24 panels", main.txtCommand.Text)
+        Assert.Equal(Path.ChangeExtension(coarse, ".msh"), modProject.Project.SMOutputFiles(modProject.iSMO).Name)
+    End Sub
+
+    ''' <summary>Mesh > Solver with the decks checked that are that many from the end of the list.</summary>
+    Private Shared Sub RunSolver(ParamArray fromEnd() As Integer)
         Using form As New RunSolForm
             For Each SMI As strSMInput In modProject.Project.SMInputFiles
                 form.clbInpFiles.Items.Add(SMI.Name)
             Next
-            form.clbInpFiles.SetItemChecked(modProject.Project.SMInputFiles.Count - 1, True)
-            GetType(RunSolForm).GetMethod("butRunSolver_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, New Object() {Nothing, EventArgs.Empty})
+            For Each i As Integer In fromEnd
+                form.clbInpFiles.SetItemChecked(form.clbInpFiles.Items.Count - i, True)
+            Next
+            Invoke(form, "butRunSolver_Click", Nothing, EventArgs.Empty)
         End Using
-
-        Assert.Equal(6, modProject.Project.Elements.Count)
     End Sub
 
     ''' <summary>A mesh file of four points and the given panel lines.</summary>
