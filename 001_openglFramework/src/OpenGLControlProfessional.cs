@@ -1001,7 +1001,7 @@ namespace openglFramework
                 try
                 {
                     // Read the 80 bytes at the beginning of the file 
-                    string header = new string(br.ReadChars(80));
+                    byte[] header = br.ReadBytes(80);
                     // The triangle count sits right after the 80-byte header, as a little-endian
                     // Int32, which is the order BinaryReader reads.
                     int numTris = br.ReadInt32();
@@ -1077,11 +1077,11 @@ namespace openglFramework
                         // Assemble triangle
                         if(sio.standardImport)
                         {
-                            // A zero color word decodes to Color.Black, so such triangles take
-                            // DefaultSTLColor. Color == compares the stored ARGB value, and
-                            // FromArgb gives alpha 255, which matches the named Black.
+                            // A zero color word decodes to black, so such triangles take
+                            // DefaultSTLColor. The ARGB values are compared: Color == also
+                            // compares names, and the named Black has one.
                             Triangle t = new Triangle(n, v1, v2, v3, 
-                                                      color == Color.Black ? DefaultSTLColor : color);
+                                                      color.ToArgb() == Color.Black.ToArgb() ? DefaultSTLColor : color);
                             ((StlModel)ep).Add(t);
                         }
                         else

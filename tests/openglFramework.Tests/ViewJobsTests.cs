@@ -103,16 +103,17 @@ namespace openglFramework.Tests
         [Fact]
         public void BinaryStlImportThroughItsOptionsDialogWritesBackTheSameFacets()
         {
-            // A tetrahedron with red, green, blue and uncoloured facets.
+            // A tetrahedron with red, green, blue and uncoloured facets, after a header of 40 "é"
+            // in UTF-8: 80 bytes, but 40 characters.
             float[][] v = { new float[] { 0, 0, 0 }, new float[] { 40, 0, 0 }, new float[] { 0, 40, 0 }, new float[] { 0, 0, 40 } };
-            int[][] f = { new[] { 0, 2, 1 }, new[] { 0, 1, 3 }, new[] { 0, 3, 2 } };
-            float[][] n = { new float[] { 0, 0, -1 }, new float[] { 0, -1, 0 }, new float[] { -1, 0, 0 } };
-            ushort[] c = { 31, 31 << 5, 31 << 10 };
+            int[][] f = { new[] { 0, 2, 1 }, new[] { 0, 1, 3 }, new[] { 0, 3, 2 }, new[] { 0, 2, 1 } };
+            float[][] n = { new float[] { 0, 0, -1 }, new float[] { 0, -1, 0 }, new float[] { -1, 0, 0 }, new float[] { 0, 0, -1 } };
+            ushort[] c = { 31, 31 << 5, 31 << 10, 0 };
             var ms = new MemoryStream();
             var bw = new BinaryWriter(ms);
-            bw.Write(new byte[80]);
-            bw.Write(3);
-            for (int i = 0; i < 3; i++)
+            bw.Write(System.Text.Encoding.UTF8.GetBytes(new string('é', 40)));
+            bw.Write(4);
+            for (int i = 0; i < 4; i++)
             {
                 foreach (float x in n[i].Concat(v[f[i][0]]).Concat(v[f[i][1]]).Concat(v[f[i][2]])) bw.Write(x);
                 bw.Write(c[i]);
@@ -123,15 +124,13 @@ namespace openglFramework.Tests
 
             WithView(200, 200, view =>
             {
-                // The options dialog is modal: its OK button is clicked once it shows.
+                // The options dialog is modal: its OK button is clicked once it shows. A message
+                // box (the file refused) is closed, so the test fails rather than waits.
                 var t = new Timer { Interval = 50 };
                 t.Tick += delegate
                 {
-                    foreach (Form o in Application.OpenForms.OfType<StlImportOptions>().ToArray())
-                    {
-                        t.Stop();
-                        ((Button)o.AcceptButton).PerformClick();
-                    }
+                    foreach (Form o in Application.OpenForms.Cast<Form>().Where(o => o.Modal).ToArray())
+                        if (o is StlImportOptions) ((Button)o.AcceptButton).PerformClick(); else o.Close();
                 };
                 t.Start();
                 Assert.True((bool)Call(view, "ReadBinarySTL", file));
@@ -141,7 +140,8 @@ namespace openglFramework.Tests
                 string back = Path.ChangeExtension(file, ".out.stl");
                 Call(view, "WriteBinarySTL", back);
                 byte[] a = File.ReadAllBytes(file), b = File.ReadAllBytes(back);
-                Assert.Equal(a.Skip(80), b.Skip(80));
+                // The uncoloured facet comes back in the default colour, YellowGreen: 18 + 24<<5 + 6<<10.
+                Assert.Equal(a.Skip(80).Take(a.Length - 82).Concat(BitConverter.GetBytes((ushort)6930)), b.Skip(80));
             });
         }
 
