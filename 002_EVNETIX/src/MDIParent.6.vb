@@ -250,7 +250,8 @@ Partial Public Class MDIParent
                 If itmHullFile.Name = HullFileName Then Exit Sub
             Next itmHullFile
         End If
-        Project.HullFiles.AddHullFile(HullFileName)
+        ' A file that cannot be read adds no set, and so no group.
+        If Not Project.HullFiles.AddHullFile(HullFileName) Then tslMDIStatus.Text = "Idle" : Exit Sub
         ' The new hull file is last in the list, so its standard groups are built from Count - 1.
         FormStdHullGroups(Project.HullFiles.Count - 1)
         FillExplorer()

@@ -47,6 +47,16 @@ Public Class HullLinesTests
     End Sub
 
     <Fact>
+    Public Sub FailedImportAddsNoSetAndNoGroup()
+        Dim main As MDIParent = Program.Main()
+        Dim bad As String = Path.ChangeExtension(NewProjectWithHull(main), ".bad.mli")
+        File.WriteAllText(bad, "Garbled" & vbCrLf & "abc" & vbCrLf)
+        Assert.Equal("AddHullFile", Answered(Sub() Invoke(main, "ImportHullLines", bad)))
+        Assert.Equal(1, modProject.Project.HullFiles.Count)
+        Assert.Single(modProject.Project.Groups.Cast(Of clsGroup)())
+    End Sub
+
+    <Fact>
     Public Sub ShowDataFillsComboAndTableAndDrawsTheLinesMirrored()
         Dim main As MDIParent = Program.Main()
         NewProjectWithHull(main)

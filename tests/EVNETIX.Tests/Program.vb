@@ -38,6 +38,21 @@ Public Module Program
         target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
     End Sub
 
+    ''' <summary>Runs a job that shows a modal message box and presses OK on it; returns its caption.</summary>
+    Public Function Answered(ByVal job As Action) As String
+        Dim caption As String = Nothing
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                   caption = f.Text : f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        job()
+        t.Dispose()
+        Return caption
+    End Function
+
     Public Sub Pump()
         For i As Integer = 1 To 10
             Application.DoEvents()
