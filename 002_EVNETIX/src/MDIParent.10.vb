@@ -350,6 +350,8 @@ ExitLoop:
     End Sub
 
     Private Sub ctmSecInsert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctmSecInsert.Click
+        ' An open cell edit is committed first, into the point it was opened on.
+        dgvTable.EndEdit()
 
         ' A section can only be added once a hull file is selected.
         If iHull < 0 Then
@@ -370,6 +372,7 @@ ExitLoop:
         Dim iEntity As Integer
         Dim fpSections As strHullFile
 
+        dgvTable.EndEdit()
         If iHull < 0 Then Exit Sub
 
         iEntity = cmbEntities.SelectedIndex
@@ -390,10 +393,12 @@ ExitLoop:
     End Sub
 
     Private Sub ctmSecImpPoint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctmSecImpPoint.Click
-
+        ' The current row is read before the open edit is committed, as committing refills the grid.
+        Dim iRow As Integer = dgvTable.CurrentCellAddress.Y
+        dgvTable.EndEdit()
         If dgvTable.Rows.Count > 0 Then
             ' The new point goes at the current row, or at 0 when the grid is empty.
-            InsertSectionPoint(dgvTable.CurrentRow.Index)
+            InsertSectionPoint(iRow)
         Else
             InsertSectionPoint(0)
         End If
@@ -403,8 +408,9 @@ ExitLoop:
     End Sub
 
     Private Sub ctmSecRemPoint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctmSecRemPoint.Click
-
-        RemoveSectionPoint(dgvTable.CurrentRow.Index)
+        Dim iRow As Integer = dgvTable.CurrentCellAddress.Y
+        dgvTable.EndEdit()
+        RemoveSectionPoint(iRow)
 
         Call cmbEntities_SelectedIndexChanged(Nothing, Nothing)
 

@@ -532,7 +532,7 @@ ErrHand:
 
     Private Sub cmbEntities_SelectedIndexChanged(ByVal sender As System.Object, _
                                              ByVal e As System.EventArgs) Handles cmbEntities.SelectedIndexChanged
-
+        dgvTable.EndEdit()                                                                          ' Commit an open edit into the section it was opened on
         iEntity = cmbEntities.SelectedIndex                                                         ' Redefine an active hull lines entity
         If Not Project.Views.Item(iView).hulGroups Is Nothing Then
             If Project.Views.Item(iView).hulGroups.Count > 0 Then
