@@ -386,6 +386,9 @@ Partial Public Class MDIParent
                         If itmView.hulGroups.Count = 1 Then
                             If itmView.hulGroups.Item(0) = iHull Then
                                 itmView.hulGroups.RemoveAt(0)
+                            ElseIf itmView.hulGroups.Item(0) > iHull Then
+                                ' A later hull file moves down one position, as in HullFiles.
+                                itmView.hulGroups.Item(0) -= 1
                             End If
                         End If
                     End If
@@ -427,8 +430,9 @@ Partial Public Class MDIParent
         End If
         ' Hull files after iHull move down one position once this one is removed.
         Project.HullFiles.RemoveAt(iHull)
-        ' The entity combo box is cleared only when it was showing the deleted hull file.
-        If cmbEntities.Tag = iHull Then FillEntComboBox(cmbEntities, -1)
+        ' No hull file is selected after the delete, so the entity combo box and the table show none.
+        iHull = -1
+        FillEntComboBox(cmbEntities, -1)
         RefreshControls()
         Project.Views.RefreshActiveView()
         IsChanged = True

@@ -20,11 +20,15 @@ Public Class HullLinesTests
         Return mli
     End Function
 
-    ''' <summary>Left-clicks the set's node under HULL LINES and double-clicks it.</summary>
-    Private Shared Sub ShowData(ByVal main As MDIParent)
-        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "HULL LINES").Nodes(0)
+    ''' <summary>Left-clicks a set's node under HULL LINES and double-clicks it.</summary>
+    Private Shared Sub ShowData(ByVal main As MDIParent, Optional ByVal i As Integer = 0)
+        main.fgExplorer.SelectedNode = HullNode(main, i)
         Invoke(main, "ExplorerDoubleClick")
     End Sub
+
+    Private Shared Function HullNode(ByVal main As MDIParent, ByVal i As Integer) As TreeNode
+        Return main.fgExplorer.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "HULL LINES").Nodes(i)
+    End Function
 
     Private Shared Function Section(ByVal i As Integer) As clsPoint
         Return modProject.Project.HullFiles(0).Sections(i).SecPts
@@ -177,6 +181,21 @@ Public Class HullLinesTests
         Assert.Equal(0, modProject.Project.HullFiles.Count)
         Assert.Equal(0, modProject.Project.Groups.Count)
         Assert.Equal(0, modDrawings.actOpenGL.openGLControl1.model.HullLines.entities.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAnEarlierSetKeepsTheViewOnItsSetAndSelectsNone()
+        Dim main As MDIParent = Program.Main()
+        Dim copy As String = Path.ChangeExtension(NewProjectWithHull(main), ".copy.mli")
+        File.Copy(modProject.Project.HullFiles(0).Name, copy)
+        Invoke(main, "ImportHullLines", copy)
+        ShowData(main, 1)
+        ' Selecting the first set's node makes it the one Delete acts on.
+        main.fgExplorer.SelectedNode = HullNode(main, 0)
+        Assert.Null(Answered(Sub() Invoke(main, "miMeshHulLinDelete_Click", Nothing, EventArgs.Empty)))
+        Assert.Equal(0, modProject.Project.Views(modDrawings.iView).hulGroups(0))
+        Invoke(main, "miMeshHulLinDelete_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(copy, Assert.Single(modProject.Project.HullFiles.Cast(Of strHullFile)()).Name)
     End Sub
 
     <Fact>
