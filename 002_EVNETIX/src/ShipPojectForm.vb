@@ -1,6 +1,8 @@
 Public Class ShipPojectForm
 
 #Region "Forms and Modules Members Definitions"
+    ' The deck the form was filled for; the change handlers and Save write only to it.
+    Private iSMI As Integer = -1
 
     ''' <summary>
     ''' Loads record iSMI of Project.SMInputFiles into the controls; with no list or an index out of
@@ -10,9 +12,9 @@ Public Class ShipPojectForm
         Dim tmpSMInput As strSMInput
 
         If Project.SMInputFiles Is Nothing Then Exit Sub
-        ' This parameter is not the iSMI the change handlers use, and filling the form does not
-        ' move that index.
+        ' Filling the form does not move the selected deck, modProject.iSMI.
         If iSMI < 0 Or iSMI > Project.SMInputFiles.Count - 1 Then Exit Sub
+        Me.iSMI = iSMI
 
         tmpSMInput = Project.SMInputFiles.Item(iSMI)
 
@@ -428,13 +430,13 @@ Public Class ShipPojectForm
         If Project.SMInputFiles Is Nothing Then Exit Sub
         If Project.SMInputFiles.Count <= 0 Then Exit Sub
 
-        ' Nothing is saved or shown when iSMI is outside the list. Only the record's Name is
-        ' passed to SaveSMInputFile, and the message follows any call that returns without an
-        ' exception.
+        ' Nothing is saved or shown when iSMI is outside the list. Only the record's Name and the
+        ' form's deck are passed to SaveSMInputFile, and the message follows any call that returns
+        ' without an exception.
         If iSMI > -1 And iSMI < Project.SMInputFiles.Count Then
 
             tmpSMInput = Project.SMInputFiles.Item(iSMI)
-            SaveSMInputFile(tmpSMInput.Name)
+            SaveSMInputFile(tmpSMInput.Name, iSMI)
             MsgBox("Solver Input Data prepared successfully!")
         End If
 

@@ -421,9 +421,11 @@ L2:
         Exit Sub
     End Sub
 
-    Public Sub SaveSMInputFile(ByVal FileName As String)
+    Public Sub SaveSMInputFile(ByVal FileName As String, Optional ByVal iSMI As Integer = -1)
         If Project.SMInputFiles Is Nothing Then Exit Sub
-        ' iSMI selects which loaded entry is written. Out of range, nothing is written.
+        ' iSMI, or else the selected deck, selects which loaded entry is written. Out of range,
+        ' nothing is written.
+        If iSMI < 0 Then iSMI = modProject.iSMI
         If iSMI > Project.SMInputFiles.Count - 1 Then Exit Sub
 
         Dim actSMIF As strSMInput = Project.SMInputFiles(iSMI)

@@ -78,6 +78,22 @@ Public Class InputDeckTests
     End Sub
 
     <Fact>
+    Public Sub InputFormWritesAndSavesOnlyItsOwnDeck()
+        Dim main As MDIParent = Program.Main()
+        Dim own As Integer = ImportDeck(main), other As Integer = ImportDeck(main)
+        modProject.iSMI = own
+        main.miMeshInpDatShoInpForm.PerformClick()
+        Dim form As ShipPojectForm = modProject.actShiProForm
+        modProject.iSMI = other                          ' another deck selected in the explorer
+        form.txtDraught.Text = "8.25"
+        Answered(Sub() form.butSaveInpData.PerformClick())
+        form.Close()
+        Assert.Equal(6.5F, modProject.Project.SMInputFiles(other).T)
+        Assert.Contains("8.25", File.ReadAllText(modProject.Project.SMInputFiles(own).Name))
+        Assert.DoesNotContain("8.25", File.ReadAllText(modProject.Project.SMInputFiles(other).Name))
+    End Sub
+
+    <Fact>
     Public Sub CreateMeshWithoutADeckLeavesNoBusyCursor()
         Dim main As MDIParent = Program.Main()
         modProject.iSMI = If(modProject.Project.SMInputFiles Is Nothing, 0, modProject.Project.SMInputFiles.Count)
