@@ -533,6 +533,9 @@ Err:
                     If .SMInputFiles Is Nothing Then Exit Sub
                     If iSMI > .SMInputFiles.Count - 1 Then Exit Sub
                     .SMInputFiles.RemoveAt(iSMI)
+                    ' No deck is selected after the delete, so the side table shows none.
+                    iSMI = -1
+                    If idgvTable = "Mesh" Then dgvTable.Columns.Clear() : dgvTable.Rows.Clear()
             End Select
         End With
         FillExplorer()
