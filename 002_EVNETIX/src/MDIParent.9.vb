@@ -273,7 +273,9 @@ Partial Public Class MDIParent
         strValues(27) = SMI.IAB
         If SMI.IFL = 1 Then strValues(28) = "Yes" Else strValues(28) = "No"
 
-        ' The flag stays True only while the cells below are filled.
+        ' The flag stays True only while the cells below are filled; then it is as before, so an
+        ' open input form goes on storing its edits.
+        Dim bInterMode As Boolean = modProject.InterMode
         modProject.InterMode = True             ' Avoid Updating Data
 
         ' Grid row i shows strValues(i), so the grid must have at least 35 rows in template order.
@@ -283,7 +285,7 @@ Partial Public Class MDIParent
             dgvTable.Rows(i).Cells(1).Value = strValues(i)
         Next
 
-        modProject.InterMode = False            ' Restart updating
+        modProject.InterMode = bInterMode       ' Restart updating
 
     End Sub
 

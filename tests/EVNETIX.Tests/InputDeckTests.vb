@@ -17,6 +17,15 @@ Public Class InputDeckTests
         Return modProject.Project.SMInputFiles.Count - 1
     End Function
 
+    ''' <summary>Selects deck i in the explorer and double-clicks it, which fills the side table.</summary>
+    Private Shared Sub DoubleClickDeck(ByVal main As MDIParent, ByVal i As Integer)
+        ' The program reads the template beside its executable.
+        modProject.AppPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
+        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
+            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & i)
+        Invoke(main, "ExplorerDoubleClick")
+    End Sub
+
     <Fact>
     Public Sub ExportedDeckImportsAgainWithTheSameValues()
         Dim main As MDIParent = Program.Main()
@@ -41,11 +50,7 @@ Public Class InputDeckTests
     Public Sub SideTableRefusesOutOfRangeEditsAndStoresOthers()
         Dim main As MDIParent = Program.Main()
         Dim i As Integer = ImportDeck(main)
-        ' The program reads the template beside its executable.
-        modProject.AppPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
-        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
-            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & i)
-        Invoke(main, "ExplorerDoubleClick")
+        DoubleClickDeck(main, i)
         Assert.Equal("6.5", main.dgvTable.Rows(20).Cells(1).Value)
         Assert.Equal("Column wise format (IDHF=4)", main.dgvTable.Rows(4).Cells(1).Value)
 
@@ -84,7 +89,7 @@ Public Class InputDeckTests
         modProject.iSMI = own
         main.miMeshInpDatShoInpForm.PerformClick()
         Dim form As ShipPojectForm = modProject.actShiProForm
-        modProject.iSMI = other                          ' another deck selected in the explorer
+        DoubleClickDeck(main, other)                     ' its side table filled while the form stays open
         form.txtDraught.Text = "8.25"
         Answered(Sub() form.butSaveInpData.PerformClick())
         form.Close()
