@@ -38,7 +38,8 @@ Public Module Program
         target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
     End Sub
 
-    ''' <summary>Runs a job that shows a modal message box and presses OK on it; returns its caption.</summary>
+    ''' <summary>Runs a job that shows a modal window (a message box, a file dialog) and closes it as
+    ''' its OK or Cancel would; returns its caption.</summary>
     Public Function Answered(ByVal job As Action) As String
         Dim caption As String = Nothing
         Dim t As New Timer With {.Interval = 50}

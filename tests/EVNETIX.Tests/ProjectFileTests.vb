@@ -46,19 +46,6 @@ Public Class ProjectFileTests
         Return main.MdiChildren.Select(Function(f) f.Text).OrderBy(Function(s) s).ToArray()
     End Function
 
-    ''' <summary>While the returned timer runs, each modal window (a file dialog, a message box) is
-    ''' closed as soon as it shows, as its Cancel button would.</summary>
-    Private Shared Function CloseModalWindows() As Timer
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal).ToArray()
-                                   f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
     <Fact>
     Public Sub SavedProjectOpensWithItsViewsHullLinesDeckAndMesh()
         Dim main As MDIParent = Program.Main()
@@ -115,9 +102,8 @@ Public Class ProjectFileTests
         Dim main As MDIParent = Program.Main()
         SaveSampleProject(main, "ship.evnetix")
 
-        Using CloseModalWindows()
-            Invoke(main, "miOpenReport_Click", main.miFileOpen, EventArgs.Empty)
-        End Using
+        ' The file dialog is closed as its Cancel button would.
+        Answered(Sub() Invoke(main, "miOpenReport_Click", main.miFileOpen, EventArgs.Empty))
 
         Assert.Equal("", modProject.FileName)
         Assert.Equal("EVNETIX - Ship Mesh Generation and Visualization", main.Text)
@@ -135,9 +121,7 @@ Public Class ProjectFileTests
         Dim file As String = SaveSampleProject(main, "ship.evnetix")
         IO.File.WriteAllText(file, "not a project")
 
-        Using CloseModalWindows()
-            Invoke(main, "miOpenReport_Click", Nothing, EventArgs.Empty)
-        End Using
+        Answered(Sub() Invoke(main, "miOpenReport_Click", Nothing, EventArgs.Empty))
 
         Assert.Equal("", modProject.FileName)
         Assert.Equal("EVNETIX - Ship Mesh Generation and Visualization", main.Text)
