@@ -207,6 +207,10 @@ Partial Public Class MDIParent
 
         actOpenGL = Nothing
         iView = -1
+        ' The section list and the side table are cleared with the project they showed.
+        cmbEntities.Items.Clear()
+        cmbEntities.Text = "No data to show..."
+        dgvTable.Columns.Clear() : dgvTable.Rows.Clear()
         ' An empty FileName gives the plain title. Otherwise the title uses sbExtract on the
         ' project file name.
         If FileName = "" Then

@@ -127,4 +127,19 @@ Public Class ProjectFileTests
         Assert.Equal("EVNETIX - Ship Mesh Generation and Visualization", main.Text)
     End Sub
 
+    <Fact>
+    Public Sub NewLeavesTheSideTableEmpty()
+        Dim main As MDIParent = Program.Main()
+        SaveSampleProject(main, "ship.evnetix")
+        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "HULL LINES").Nodes(0)
+        Invoke(main, "ExplorerDoubleClick")
+        Assert.NotEmpty(main.dgvTable.Rows)
+        modProject.IsChanged = False
+
+        Invoke(main, "miFileNew_Click", Nothing, EventArgs.Empty)
+
+        Assert.Empty(main.dgvTable.Rows)
+        Assert.Empty(main.cmbEntities.Items)
+    End Sub
+
 End Class
