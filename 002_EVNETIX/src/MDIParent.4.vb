@@ -225,7 +225,6 @@ ReadDone:
             Me.Text = "EVNETIX - " + sbExtract(FileName, IO.Path.DirectorySeparatorChar, False)
         End If
         Application.DoEvents()
-        Call RefreshControls()
         Call LoadVisibleViews()
 
         ' Only a mesh import puts every group into the active view, so the imported mesh shows
@@ -234,6 +233,9 @@ ReadDone:
             Call AddGroupsToView()
             Project.Views.RefreshActiveView()
         End If
+        ' The explorer is filled once the views are open and hold their groups, so it marks the
+        ' groups they show.
+        Call RefreshControls()
 
         Exit Sub
 ErrHandler:

@@ -142,4 +142,17 @@ Public Class ProjectFileTests
         Assert.Empty(main.cmbEntities.Items)
     End Sub
 
+    <Fact>
+    Public Sub OpenedMeshHasItsShownGroupsMarkedInTheExplorer()
+        Dim main As MDIParent = Program.Main()
+        modProject.IsChanged = False
+        modProject.FileName = Path.Combine(WriteSamples(), "ship.msh")
+
+        Invoke(main, "miOpenReport_Click", Nothing, EventArgs.Empty)
+
+        Dim groups = main.fgExplorer.Nodes(3).Nodes(modProject.iSMO).Nodes(0).Nodes.Cast(Of TreeNode)()    ' MESH DATA > mesh > GROUPS
+        Assert.Equal(New String() {"Bottom", "Side"}, groups.Select(Function(n) n.Text).ToArray())
+        Assert.All(groups, Sub(n) Assert.True(n.NodeFont.Bold))
+    End Sub
+
 End Class
