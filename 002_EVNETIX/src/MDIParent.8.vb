@@ -533,6 +533,15 @@ Err:
                     If .SMInputFiles Is Nothing Then Exit Sub
                     If iSMI > .SMInputFiles.Count - 1 Then Exit Sub
                     .SMInputFiles.RemoveAt(iSMI)
+                    ' An open input form keeps its own deck: a later deck moves down one place, and
+                    ' the form of the deleted deck is closed.
+                    If Not actShiProForm Is Nothing Then
+                        If actShiProForm.iSMI = iSMI Then
+                            actShiProForm.Close()
+                        ElseIf actShiProForm.iSMI > iSMI Then
+                            actShiProForm.iSMI -= 1
+                        End If
+                    End If
                     ' No deck is selected after the delete, so the side table shows none.
                     iSMI = -1
                     If idgvTable = "Mesh" Then dgvTable.Columns.Clear() : dgvTable.Rows.Clear()

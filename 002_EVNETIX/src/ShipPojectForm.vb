@@ -2,7 +2,7 @@ Public Class ShipPojectForm
 
 #Region "Forms and Modules Members Definitions"
     ' The deck the form was filled for; the change handlers and Save write only to it.
-    Private iSMI As Integer = -1
+    Friend iSMI As Integer = -1
 
     ''' <summary>
     ''' Loads record iSMI of Project.SMInputFiles into the controls; with no list or an index out of

@@ -99,6 +99,27 @@ Public Class InputDeckTests
     End Sub
 
     <Fact>
+    Public Sub InputFormKeepsItsDeckWhenAnEarlierDeckIsDeleted()
+        Dim main As MDIParent = Program.Main()
+        Dim earlier As Integer = ImportDeck(main), own As Integer = ImportDeck(main), later As Integer = ImportDeck(main)
+        Dim ownName As String = modProject.Project.SMInputFiles(own).Name, laterText As String = File.ReadAllText(modProject.Project.SMInputFiles(later).Name)
+        modProject.iSMI = own
+        main.miMeshInpDatShoInpForm.PerformClick()
+        Dim form As ShipPojectForm = modProject.actShiProForm
+        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
+            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & earlier)
+        modProject.iSMI = earlier
+        Invoke(main, "DeleteSelectedItem")
+
+        form.txtHeel.Text = "2.5"
+        Answered(Sub() form.butSaveInpData.PerformClick())
+        form.Close()
+        Dim lines As String() = File.ReadAllLines(ownName)
+        Assert.Equal(2.5, Val(lines(Array.IndexOf(lines, "HEEL") + 1)))
+        Assert.Equal(laterText, File.ReadAllText(modProject.Project.SMInputFiles(later - 1).Name))
+    End Sub
+
+    <Fact>
     Public Sub CreateMeshWithoutADeckLeavesNoBusyCursor()
         Dim main As MDIParent = Program.Main()
         modProject.iSMI = If(modProject.Project.SMInputFiles Is Nothing, 0, modProject.Project.SMInputFiles.Count)
