@@ -84,6 +84,9 @@ Public Class ShipPojectForm
         If tmpSMInput.IKN = 1 Then Me.cmbMKnuckle.SelectedIndex = 1
         If tmpSMInput.IAB = 1 Then Me.cmbMAAWLine.SelectedIndex = 1
         If tmpSMInput.IFL = 1 Then Me.cmbMFDPanels.SelectedIndex = 1
+        ' The knuckle boxes hold the stored point whatever IKN is, so a Save keeps it.
+        Me.txtMLP1KPt.Text = Format(tmpSMInput.XKN1, "#0.0#")
+        Me.txtMVP1KPt.Text = Format(tmpSMInput.ZKN1, "#0.0#")
 
         ' The part handlers do nothing unless InterMode is True. Running them here sets the labels
         ' and enabled boxes for the loaded types and writes the record back. Once InterMode is

@@ -120,6 +120,25 @@ Public Class InputDeckTests
     End Sub
 
     <Fact>
+    Public Sub InputFormSaveKeepsTheKnucklePointOfADeckWithoutKnuckles()
+        Dim main As MDIParent = Program.Main()
+        Dim first As String = modProject.Project.SMInputFiles(ImportDeck(main)).Name
+        Dim deck As String = Path.ChangeExtension(first, ".flat.mol")
+        File.WriteAllText(deck, File.ReadAllText(first).Replace("KNUCK" & vbCrLf & "1", "KNUCK" & vbCrLf & "0") _
+            .Replace("12.250 2.125", "10.500 1.250"))
+        Invoke(main, "ImportInputData", deck)
+        modProject.iSMI = modProject.Project.SMInputFiles.Count - 1
+        main.miMeshInpDatShoInpForm.PerformClick()
+        Dim form As ShipPojectForm = modProject.actShiProForm
+
+        form.txtDraught.Text = "7.5"
+        Answered(Sub() form.butSaveInpData.PerformClick())
+        form.Close()
+        Assert.Equal(0, modProject.Project.SMInputFiles(modProject.iSMI).IKN)
+        Assert.Contains("10.500 1.250", File.ReadAllText(deck))
+    End Sub
+
+    <Fact>
     Public Sub CreateMeshWithoutADeckLeavesNoBusyCursor()
         Dim main As MDIParent = Program.Main()
         modProject.iSMI = If(modProject.Project.SMInputFiles Is Nothing, 0, modProject.Project.SMInputFiles.Count)
