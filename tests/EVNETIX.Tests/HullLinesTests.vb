@@ -21,7 +21,7 @@ Public Class HullLinesTests
     End Function
 
     ''' <summary>Left-clicks a set's node under HULL LINES and double-clicks it.</summary>
-    Private Shared Sub ShowData(ByVal main As MDIParent, Optional ByVal i As Integer = 0)
+    Friend Shared Sub ShowData(ByVal main As MDIParent, Optional ByVal i As Integer = 0)
         main.fgExplorer.SelectedNode = HullNode(main, i)
         Invoke(main, "ExplorerDoubleClick")
     End Sub

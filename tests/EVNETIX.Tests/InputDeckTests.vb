@@ -17,12 +17,17 @@ Public Class InputDeckTests
         Return modProject.Project.SMInputFiles.Count - 1
     End Function
 
+    ''' <summary>Selects deck i in the explorer.</summary>
+    Private Shared Sub SelectDeck(ByVal main As MDIParent, ByVal i As Integer)
+        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
+            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & i)
+    End Sub
+
     ''' <summary>Selects deck i in the explorer and double-clicks it, which fills the side table.</summary>
     Private Shared Sub DoubleClickDeck(ByVal main As MDIParent, ByVal i As Integer)
         ' The program reads the template beside its executable.
         modProject.AppPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
-        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
-            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & i)
+        SelectDeck(main, i)
         Invoke(main, "ExplorerDoubleClick")
     End Sub
 
@@ -106,8 +111,7 @@ Public Class InputDeckTests
         modProject.iSMI = own
         main.miMeshInpDatShoInpForm.PerformClick()
         Dim form As ShipPojectForm = modProject.actShiProForm
-        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)() _
-            .SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Tag = "SMI/" & earlier)
+        SelectDeck(main, earlier)
         modProject.iSMI = earlier
         Invoke(main, "DeleteSelectedItem")
 

@@ -131,8 +131,7 @@ Public Class ProjectFileTests
     Public Sub NewLeavesTheSideTableEmpty()
         Dim main As MDIParent = Program.Main()
         SaveSampleProject(main, "ship.evnetix")
-        main.fgExplorer.SelectedNode = main.fgExplorer.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "HULL LINES").Nodes(0)
-        Invoke(main, "ExplorerDoubleClick")
+        HullLinesTests.ShowData(main)
         Assert.NotEmpty(main.dgvTable.Rows)
         modProject.IsChanged = False
 
