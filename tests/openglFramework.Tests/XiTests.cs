@@ -58,6 +58,15 @@ namespace openglFramework.Tests
                     Assert.Equal(5000, view.model.globalMax[1]);
                 }
                 finally { xi.Dispose(); }
+
+                // An assignment of one number may open the template.
+                xi = Run(view.model, "Point.z = 7\nseparator ,\nPoint.x = token\nadd Point", "1,2");
+                try
+                {
+                    Assert.Equal("Finished parsing!", ((StatusStrip)Get(xi, "statusStrip1")).Items[0].Text);
+                    Assert.Equal(new[] { 7f, 7f }, view.model.points.entities.Cast<Point>().Skip(2).Select(p => p.Vertex1[2]));
+                }
+                finally { xi.Dispose(); }
             });
         }
 
@@ -76,6 +85,15 @@ namespace openglFramework.Tests
                     Assert.Equal("Point variable name expected", ((StatusStrip)Get(xi, "statusStrip1")).Items[0].Text);
                     Assert.Equal(box.GetFirstCharIndexFromLine(1) + 6, box.SelectionStart);
                     Assert.Empty(view.model.points.entities);
+                }
+                finally { xi.Dispose(); }
+
+                // Records read with '@' need an add or keep, also when the template ends on a blank line.
+                xi = Run(view.model, "separator ,\nPoint.x = Point.x@1 + token\n", "1,2,3");
+                try
+                {
+                    Assert.Equal(-1, (int)Get(Get(xi, "parser"), "state"));
+                    Assert.Equal("Point records can not be used if they are not recorded using 'add' or 'keep'", ((StatusStrip)Get(xi, "statusStrip1")).Items[0].Text);
                 }
                 finally { xi.Dispose(); }
             });

@@ -208,6 +208,8 @@ namespace openglFramework.Controls
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("member", null));
                                     ((Element)code.elements[code.current]).a1.index = statement.integer;
+                                    b = 0;
+                                    c = 1;
                                     statement.c += statement.extracted.Length;
                                     state = 40;
                                 }
@@ -350,10 +352,10 @@ namespace openglFramework.Controls
                                 if (statement.c == statement.chars.Length)
                                 {
                                     // At least two operands are required, so a lone condition such
-                                    // as "if token" or "x.y = 1" with a single operand is
+                                    // as "if token" with a single operand is
                                     // rejected. For an assignment, the target member counts as one
-                                    // of the two operands. For example, "a.b = 3" gives c = 1
-                                    // here, because c counts only operands after '='.
+                                    // of the two operands. For example, "a.b = 3" gives c = 2
+                                    // here, because c starts at 1 for the target.
                                     if (c >= 2)
                                     {
                                         if (b == 0)
@@ -511,14 +513,17 @@ namespace openglFramework.Controls
                     else ShowError("Inexplicable surplus of elements");
                 }
 
-            // Runs only after a successful parse, when state is 0. A class read with '@' must also
-            // appear in an add or keep, otherwise no records exist to retrieve. If the source
-            // ended on a blank or comment line, state is 1 and this check is skipped.
+            // Runs only after a successful parse, when state is not negative. A class read with '@' must also
+            // appear in an add or keep, otherwise no records exist to retrieve. The error is
+            // reported against the last line of the source.
             j = 0;
-            while ((state == 0) && (j < adapter.xiEntities.Length))
+            while ((state >= 0) && (j < adapter.xiEntities.Length))
             {
                 if ((!adapter.xiEntities[j].adding) && (adapter.xiEntities[j].recording))
+                {
+                    line--;
                     ShowError(adapter.xiEntities[j].name + " records can not be used if they are not recorded using 'add' or 'keep'");
+                }
                 j++;
             }
         }
