@@ -219,7 +219,7 @@ namespace openglFramework.Controls
         public bool ExtractNumberLiteralAtPosition(int position)
         {
             // At most one '.' is taken, so "1.2.3" gives "1.2". A trailing dot as in "5." is
-            // accepted, and the value is parsed with the current culture.
+            // accepted, and the value is parsed with the invariant culture.
             int i = 0;
             bool isNumber = true;
             bool decimalPointFound = false;
@@ -232,7 +232,7 @@ namespace openglFramework.Controls
                     i++;
                 }
                 extracted = chars.Substring(position, i);
-                number = Convert.ToDouble(extracted);
+                number = Convert.ToDouble(extracted, System.Globalization.CultureInfo.InvariantCulture);
             }
             else
                 isNumber = false;
