@@ -2,6 +2,7 @@ using System;
 using System.Drawing;
 using System.Diagnostics;
 using System.IO;
+using System.Globalization;
 using System.Collections;
 using openglFramework.Standard;
 
@@ -156,11 +157,11 @@ namespace openglFramework
 			// closest palette entry.
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine((float)p1[0]);
+			tw.WriteLine(((float)p1[0]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine((float)p1[1]);
+			tw.WriteLine(((float)p1[1]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine((float)p1[2]);
+			tw.WriteLine(((float)p1[2]).ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void WriteLINE(float x1,float y1,float z1,float x2,float y2,float z2,Color realColor,System.IO.TextWriter tw)
@@ -172,17 +173,17 @@ namespace openglFramework
 			tw.WriteLine(" 62");
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine(x1);
+			tw.WriteLine(x1.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine(y1);
+			tw.WriteLine(y1.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine(z1);
+			tw.WriteLine(z1.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 11");
-			tw.WriteLine(x2);
+			tw.WriteLine(x2.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 21");
-			tw.WriteLine(y2);
+			tw.WriteLine(y2.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 31");
-			tw.WriteLine(z2);
+			tw.WriteLine(z2.ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void WriteARC(float xCenter,float yCenter,float zCenter,float radius,float startAngle,float endAngle,float[] extrusionDir,Color realColor,System.IO.TextWriter tw)
@@ -194,24 +195,24 @@ namespace openglFramework
 			tw.WriteLine(" 62");
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine(xCenter);
+			tw.WriteLine(xCenter.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine(yCenter);
+			tw.WriteLine(yCenter.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine(zCenter);
+			tw.WriteLine(zCenter.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 40");
-			tw.WriteLine(radius);
+			tw.WriteLine(radius.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 50");
-			tw.WriteLine(startAngle);
+			tw.WriteLine(startAngle.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 51");
-			tw.WriteLine(endAngle);
+			tw.WriteLine(endAngle.ToString(CultureInfo.InvariantCulture));
 			// Extrusion direction needs at least three entries.
 			tw.WriteLine("210");
-			tw.WriteLine(extrusionDir[0]);
+			tw.WriteLine(extrusionDir[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine("220");
-			tw.WriteLine(extrusionDir[1]);
+			tw.WriteLine(extrusionDir[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine("230");
-			tw.WriteLine(extrusionDir[2]);
+			tw.WriteLine(extrusionDir[2].ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void WriteCIRCLE(float xCenter,float yCenter,float zCenter,float radius,float[] extrusionDir,Color realColor,System.IO.TextWriter tw)
@@ -223,19 +224,19 @@ namespace openglFramework
 			tw.WriteLine(" 62");
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine(xCenter);
+			tw.WriteLine(xCenter.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine(yCenter);
+			tw.WriteLine(yCenter.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine(zCenter);
+			tw.WriteLine(zCenter.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 40");
-			tw.WriteLine(radius);
+			tw.WriteLine(radius.ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine("210");
-			tw.WriteLine(extrusionDir[0]);
+			tw.WriteLine(extrusionDir[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine("220");
-			tw.WriteLine(extrusionDir[1]);
+			tw.WriteLine(extrusionDir[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine("230");
-			tw.WriteLine(extrusionDir[2]);
+			tw.WriteLine(extrusionDir[2].ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void Write3DFACE(float[] p1,float[] p2,float[] p3,float[] p4,Color realColor,System.IO.TextWriter tw)
@@ -248,31 +249,31 @@ namespace openglFramework
 			tw.WriteLine(" 62");
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine((float)p1[0]);
+			tw.WriteLine(((float)p1[0]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine((float)p1[1]);
+			tw.WriteLine(((float)p1[1]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine((float)p1[2]);
+			tw.WriteLine(((float)p1[2]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 11");
-			tw.WriteLine((float)p2[0]);
+			tw.WriteLine(((float)p2[0]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 21");
-			tw.WriteLine((float)p2[1]);
+			tw.WriteLine(((float)p2[1]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 31");
-			tw.WriteLine((float)p2[2]);
+			tw.WriteLine(((float)p2[2]).ToString(CultureInfo.InvariantCulture));
 			
 			tw.WriteLine(" 12");
-			tw.WriteLine((float)p3[0]);
+			tw.WriteLine(((float)p3[0]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 22");
-			tw.WriteLine((float)p3[1]);
+			tw.WriteLine(((float)p3[1]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 32");
-			tw.WriteLine((float)p3[2]);
+			tw.WriteLine(((float)p3[2]).ToString(CultureInfo.InvariantCulture));
 			
 			tw.WriteLine(" 13");
-			tw.WriteLine((float)p4[0]);
+			tw.WriteLine(((float)p4[0]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 23");
-			tw.WriteLine((float)p4[1]);
+			tw.WriteLine(((float)p4[1]).ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 33");
-			tw.WriteLine((float)p4[2]);
+			tw.WriteLine(((float)p4[2]).ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void WritePOLYLINE(float[,] points,Color realColor,System.IO.TextWriter tw)
@@ -300,11 +301,11 @@ namespace openglFramework
 				tw.WriteLine("  0");
 				tw.WriteLine("VERTEX");
 				tw.WriteLine(" 10");
-				tw.WriteLine(points[i,0]);
+				tw.WriteLine(points[i,0].ToString(CultureInfo.InvariantCulture));
 				tw.WriteLine(" 20");
-				tw.WriteLine(points[i,1]);
+				tw.WriteLine(points[i,1].ToString(CultureInfo.InvariantCulture));
 				tw.WriteLine(" 30");
-				tw.WriteLine(points[i,2]);
+				tw.WriteLine(points[i,2].ToString(CultureInfo.InvariantCulture));
 			}
 			tw.WriteLine("  0");
 			tw.WriteLine("SEQEND");
@@ -339,15 +340,15 @@ namespace openglFramework
 						break;
 
 					case "10":
-						x = Convert.ToSingle(tr.ReadLine().Trim());
+						x = Convert.ToSingle(tr.ReadLine().Trim(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "20":
-						y = Convert.ToSingle(tr.ReadLine().Trim());
+						y = Convert.ToSingle(tr.ReadLine().Trim(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "30":
-						z = Convert.ToSingle(tr.ReadLine().Trim());
+						z = Convert.ToSingle(tr.ReadLine().Trim(), CultureInfo.InvariantCulture);
 						break;
 					
 					// Unknown codes skip their value line so pairs stay aligned.
@@ -380,22 +381,22 @@ namespace openglFramework
 						break;
 					
 					case "10": //The x-value of startpoint
-						p1[0] = Convert.ToSingle(tr.ReadLine());
+						p1[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "20": //The y-value of startpoint
-						p1[1] = Convert.ToSingle(tr.ReadLine());
+						p1[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "30": //The z-value of startpoint
-						p1[2] = Convert.ToSingle(tr.ReadLine());
+						p1[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "11": //The x-value of endpoint
-						p2[0] = Convert.ToSingle(tr.ReadLine());
+						p2[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "21": //The y-value of endpoint
-						p2[1] = Convert.ToSingle(tr.ReadLine());
+						p2[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "31": //The z-value of endpoint
-						p2[2] = Convert.ToSingle(tr.ReadLine());
+						p2[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					default:
 						tr.ReadLine();
@@ -428,35 +429,35 @@ namespace openglFramework
 						break;
 					
 					case "10":
-						c[0] = Convert.ToSingle(tr.ReadLine());
+						c[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "20":
-						c[1] = Convert.ToSingle(tr.ReadLine());
+						c[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "30":
-						c[2] = Convert.ToSingle(tr.ReadLine());
+						c[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 
 					case "40":
-						r = Convert.ToSingle(tr.ReadLine());
+						r = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 
 					case "50":
-						sa = Convert.ToSingle(tr.ReadLine());
+						sa = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "51":
-						ea = Convert.ToSingle(tr.ReadLine());
+						ea = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "210":
-						extrusionDir[0] = Convert.ToDouble(tr.ReadLine());
+						extrusionDir[0] = Convert.ToDouble(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "220":
-						extrusionDir[1] = Convert.ToDouble(tr.ReadLine());
+						extrusionDir[1] = Convert.ToDouble(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "230":
-						extrusionDir[2] = Convert.ToDouble(tr.ReadLine());
+						extrusionDir[2] = Convert.ToDouble(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					default:
 						tr.ReadLine();
@@ -487,28 +488,28 @@ namespace openglFramework
 						break;
 					
 					case "10":
-						c[0] = Convert.ToSingle(tr.ReadLine());
+						c[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 
 					case "20":
-						c[1] = Convert.ToSingle(tr.ReadLine());
+						c[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "30":
-						c[2] = Convert.ToSingle(tr.ReadLine());
+						c[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "40":
-						r = Convert.ToSingle(tr.ReadLine());
+						r = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "210":
-						extrusionDir[0] = Convert.ToDouble(tr.ReadLine());
+						extrusionDir[0] = Convert.ToDouble(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "220":
-						extrusionDir[1] = Convert.ToDouble(tr.ReadLine());
+						extrusionDir[1] = Convert.ToDouble(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "230":
-						extrusionDir[2] = Convert.ToDouble(tr.ReadLine());
+						extrusionDir[2] = Convert.ToDouble(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					default:
 						tr.ReadLine();
@@ -547,43 +548,43 @@ namespace openglFramework
 						break;
 					
 					case "10": //x1
-						p1[0] = Convert.ToSingle(tr.ReadLine());
+						p1[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "20": //y1
-						p1[1] = Convert.ToSingle(tr.ReadLine());
+						p1[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "30": //z1
-						p1[2] = Convert.ToSingle(tr.ReadLine());
+						p1[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "11": //x2
-						p2[0] = Convert.ToSingle(tr.ReadLine());
+						p2[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "21": //y2
-						p2[1] = Convert.ToSingle(tr.ReadLine());
+						p2[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "31": //z2
-						p2[2] = Convert.ToSingle(tr.ReadLine());
+						p2[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 
 					case "12": //x3
-						p3[0] = Convert.ToSingle(tr.ReadLine());
+						p3[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "22": //y3
-						p3[1] = Convert.ToSingle(tr.ReadLine());
+						p3[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "32": //z3
-						p3[2] = Convert.ToSingle(tr.ReadLine());
+						p3[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "13": //x4
-						p4[0] = Convert.ToSingle(tr.ReadLine());
+						p4[0] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "23": //y4
-						p4[1] = Convert.ToSingle(tr.ReadLine());
+						p4[1] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					case "33": //z4
-						p4[2] = Convert.ToSingle(tr.ReadLine());
+						p4[2] = Convert.ToSingle(tr.ReadLine(), CultureInfo.InvariantCulture);
 						break;
 					
 					default:
@@ -661,15 +662,15 @@ namespace openglFramework
 				{
 
 					case "10":
-						vertex[0] = Convert.ToSingle(tr.ReadLine().Trim());
+						vertex[0] = Convert.ToSingle(tr.ReadLine().Trim(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "20":
-						vertex[1] = Convert.ToSingle(tr.ReadLine().Trim());
+						vertex[1] = Convert.ToSingle(tr.ReadLine().Trim(), CultureInfo.InvariantCulture);
 						break;
 					
 					case "30":
-						vertex[2] = Convert.ToSingle(tr.ReadLine().Trim());
+						vertex[2] = Convert.ToSingle(tr.ReadLine().Trim(), CultureInfo.InvariantCulture);
 						break;
 					
 					default:
