@@ -41,6 +41,14 @@ namespace openglFramework.Geometry
                 e1 = 1F;
                 e2 = 0F;
                 e3 = 0F;
+                if (System.Math.Abs(angle - System.Math.PI) < 0.001f)
+                {
+                    // Half turn: use an axis perpendicular to currentD (cross with Y if currentD lies near X, else with X).
+                    if (System.Math.Abs(currentD[0]) > 0.9f * modCurr) { e1 = -currentD[2]; e2 = 0F; e3 = currentD[0]; }
+                    else { e1 = 0F; e2 = currentD[2]; e3 = -currentD[1]; }
+                    D = (float)System.Math.Sqrt(e1 * e1 + e2 * e2 + e3 * e3);
+                    e1 /= D; e2 /= D; e3 /= D;
+                }
             }
             float q0 = (float)System.Math.Cos(angle / 2.0f);
             float q1 = (float)System.Math.Sin(angle / 2.0f);
@@ -82,15 +90,16 @@ namespace openglFramework.Geometry
             }
             else if (System.Math.Abs(angle - System.Math.PI) < 0.001f)
             {
-                l11 = -1F;
-                l12 = 0F;
-                l13 = 0F;
-                l21 = 0F;
-                l22 = -1F;
-                l23 = 0F;
-                l31 = 0F;
-                l32 = 0F;
-                l33 = -1F;
+                float m2 = axis[0] * axis[0] + axis[1] * axis[1] + axis[2] * axis[2];
+                l11 = 2F * axis[0] * axis[0] / m2 - 1F;
+                l12 = 2F * axis[0] * axis[1] / m2;
+                l13 = 2F * axis[0] * axis[2] / m2;
+                l21 = 2F * axis[1] * axis[0] / m2;
+                l22 = 2F * axis[1] * axis[1] / m2 - 1F;
+                l23 = 2F * axis[1] * axis[2] / m2;
+                l31 = 2F * axis[2] * axis[0] / m2;
+                l32 = 2F * axis[2] * axis[1] / m2;
+                l33 = 2F * axis[2] * axis[2] / m2 - 1F;
             }
             else
             {
