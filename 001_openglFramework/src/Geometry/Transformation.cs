@@ -44,9 +44,12 @@ namespace openglFramework.Geometry
             R[2, 0] = y[0];
             R[2, 1] = y[1];
             R[2, 2] = y[2];
-            // T is q1 itself, so Apply maps 0 to q1, and R's rows are expressed in the frame's
+            // T is -R·q1, so Apply maps q1 to 0, and R's rows are expressed in the frame's
             // axes.
-            T = new double[]{q1[0], q1[1], q1[2]};
+            T = new double[]{
+                -(R[0, 0] * q1[0] + R[0, 1] * q1[1] + R[0, 2] * q1[2]),
+                -(R[1, 0] * q1[0] + R[1, 1] * q1[1] + R[1, 2] * q1[2]),
+                -(R[2, 0] * q1[0] + R[2, 1] * q1[1] + R[2, 2] * q1[2])};
         }
 
         /// <summary>
@@ -172,16 +175,16 @@ namespace openglFramework.Geometry
         /// <param name="z">Coordenada z do ponto</param>
         public void ApplyInv(ref float x, ref float y, ref float z)
         {
-            // Uses Rᵀ like ApplyRot but still adds T afterwards, not subtracting it first, so this
-            // is not the algebraic inverse of Apply when T is nonzero.
-            float[] p = { x, y, z };
+            // Subtracts T first and then uses Rᵀ like ApplyRot, so this is the algebraic inverse
+            // of Apply.
+            float[] p = { x - (float)this.T[0], y - (float)this.T[1], z - (float)this.T[2] };
             float[] pp = new float[3];
             for (byte j = 0; j < 3; j++)
                 for (byte k = 0; k < 3; k++)
                     pp[j] += (float)(p[k] * this.R[k, j]);
-            x = pp[0] + (float)this.T[0];
-            y = pp[1] + (float)this.T[1];
-            z = pp[2] + (float)this.T[2];
+            x = pp[0];
+            y = pp[1];
+            z = pp[2];
         }
 
         /// <summary>
