@@ -209,7 +209,10 @@ namespace openglFramework.Standard
     
     public override void ApplyTransform(Transformation t)
     {
-      this.t.Add(t);
+      if (this.t == null)
+        this.t = t.Duplicate();
+      else
+        this.t.Add(t);
 		}
 
 
@@ -231,11 +234,13 @@ namespace openglFramework.Standard
 		public override void WriteDXF(Dxf dxf, TextWriter tw)
 		{
 			float xM = this.xCenter, yM = this.yCenter, zM = this.zCenter;
-			t.Apply(ref xM, ref yM, ref zM);
+			if (t != null)
+				t.Apply(ref xM, ref yM, ref zM);
 			float[] zAxisM = new float[3];
 			zAxisM[2] = 1;
 			// The arc's normal is the local Z axis passed through the inverse rotation.
-			t.ApplyRotInv(ref zAxisM[0], ref zAxisM[1], ref zAxisM[2]);
+			if (t != null)
+				t.ApplyRotInv(ref zAxisM[0], ref zAxisM[1], ref zAxisM[2]);
 			Transformation tECS = this.AutocadECS(new double[3] {zAxisM[0],zAxisM[1],zAxisM[2]});
 			tECS.ApplyRotInv(ref xM, ref yM, ref zM);
 			dxf.WriteARC(xM, yM, zM, this.radius, this.startAngle, this.endAngle, zAxisM, this.color, tw);
