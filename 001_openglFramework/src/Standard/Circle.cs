@@ -57,10 +57,12 @@ namespace openglFramework.Standard
 		public override void WriteDXF(Dxf dxf, TextWriter tw)
 		{
 			float xM = this.xCenter, yM = this.yCenter, zM = this.zCenter;
-			t.Apply(ref xM, ref yM, ref zM);
+			if (t != null)
+				t.Apply(ref xM, ref yM, ref zM);
 			float[] zAxisM = new float[3];
 			zAxisM[2] = 1;
-			t.ApplyRotInv(ref zAxisM[0], ref zAxisM[1], ref zAxisM[2]);
+			if (t != null)
+				t.ApplyRotInv(ref zAxisM[0], ref zAxisM[1], ref zAxisM[2]);
 			Transformation tECS = this.AutocadECS(new double[3] {zAxisM[0],zAxisM[1],zAxisM[2]});
 			tECS.ApplyRotInv(ref xM, ref yM, ref zM);
 			dxf.WriteCIRCLE(xM, yM, zM, this.radius, zAxisM, this.color, tw);
