@@ -413,12 +413,16 @@ namespace openglFramework.Standard
             switch (normalAveragingMode)
 			{
 				case normalAveragingType.None:
-					for (int i = 0; i < numVertices; i++)
+					for (int i = 0; i < numTriangles; i++)
 					{
-						OpenGL.gl.Vertex3f(vertices[i, 0], vertices[i, 1], vertices[i, 2]);
-						OpenGL.gl.Vertex3f(vertices[i, 0] + faceNormals[i, 0], 
-						              vertices[i, 1] + faceNormals[i, 1], 
-						              vertices[i, 2] + faceNormals[i, 2]);
+						for (int k = 0; k < 3; k++)
+						{
+							int v = vIndices[i, k];
+							OpenGL.gl.Vertex3f(vertices[v, 0], vertices[v, 1], vertices[v, 2]);
+							OpenGL.gl.Vertex3f(vertices[v, 0] + faceNormals[i, 0], 
+							              vertices[v, 1] + faceNormals[i, 1], 
+							              vertices[v, 2] + faceNormals[i, 2]);
+						}
 					}
 					break;
 				case normalAveragingType.Averaged:
@@ -435,7 +439,8 @@ namespace openglFramework.Standard
 		
 		protected virtual void BuildDrawDisplayList()
 		{
-			drawList = OpenGL.gl.GenLists(1);
+			if (drawList == 0)
+				drawList = OpenGL.gl.GenLists(1);
 			OpenGL.gl.NewList(drawList, GL_COMPILE);
 			if (numTriangles > 0)
 			{
@@ -528,7 +533,8 @@ namespace openglFramework.Standard
 			else
 				BuildDrawDisplayList();
 			
-			drawForShadowList = OpenGL.gl.GenLists(1);
+			if (drawForShadowList == 0)
+				drawForShadowList = OpenGL.gl.GenLists(1);
 			OpenGL.gl.NewList(drawForShadowList, GL_COMPILE);
 				
 			// Area and volume are totalled while the shadow list is built, so Area and Volume
@@ -734,10 +740,9 @@ namespace openglFramework.Standard
 				nodes[vIndices[i, 2]] = node;
 			}
 			
-			// Face normals are the input to the angle test, so they are computed first when none
-			// exist yet.
-			if (faceNormals == null)
-				CalculateNormalsWithoutAveraging();
+			// Face normals are the input to the angle test, so they are recomputed first from the
+			// current geometry.
+			CalculateNormalsWithoutAveraging();
 			
 			// The test compares cosines; for the default 89 degrees cosAngle is about 0.0175, so
 			// faces that differ by less than 89 degrees are averaged.
@@ -946,12 +951,22 @@ namespace openglFramework.Standard
 			m.numTriangles = numTriangles;
 			m.vertices = (float[,]) vertices.Clone();
 			m.vertices2D = (float[,]) vertices2D.Clone();
-			m.vertexNormals = (float[,]) vertexNormals.Clone();
+			if (vertexNormals != null)
+				m.vertexNormals = (float[,]) vertexNormals.Clone();
 			if (faceNormals != null)
 				m.faceNormals = (float[,]) faceNormals.Clone();
 			m.vIndices = (int[,]) vIndices.Clone();
-			m.nIndices = (int[,]) nIndices.Clone();
+			if (nIndices != null)
+				m.nIndices = (int[,]) nIndices.Clone();
 			m.smoothingAngle = smoothingAngle;
+			m.normalAveragingMode = normalAveragingMode;
+			m.weld = weld;
+			m.weldThreshold = weldThreshold;
+			m.hasTexture = hasTexture;
+			m.textureName = textureName;
+			m.numTexCoords = numTexCoords;
+			if (textureCoords != null)
+				m.textureCoords = (float[,]) textureCoords.Clone();
 			m.color = color;
 			m.name = "Copy of " + name;
 			
