@@ -22,7 +22,7 @@ namespace openglFramework.Standard
         /// </summary>
         private int numVertices;      //Number of vertices.
         /// <summary>
-        /// Accumulated only by AddVertex, so it stays 0 for a copy made by Duplicate or for
+        /// Accumulated only by AddVertex (and copied by Duplicate), so it stays 0 for
         /// vertices set directly.
         /// </summary>
         private float length;          //Length of the polyline.
@@ -190,11 +190,13 @@ namespace openglFramework.Standard
         /// <returns>An exact copy of the current entity.</returns>
         public override EntityStandard Duplicate()
         {
-            // The constructor resets vIndex to 0 and length to 0 in the copy, so its Length and
-            // Closed differ from the source.
+            // The constructor resets vIndex and length, so both are copied from the source to
+            // keep Length and Closed equal.
             Polyline p=new Polyline(numVertices,color);
             p.vertices=(float[,])vertices.Clone();
             p.vertices2D=(float[,])vertices2D.Clone();
+            p.vIndex=vIndex;
+            p.length=length;
             return(p);
         }
 
