@@ -176,11 +176,13 @@ namespace openglFramework.Standard
         /// <returns>An entCoupledBeam object</returns>
         public override EntityStandard Duplicate()
         {
-            // The copy gets the vertices but keeps length 0 and vIndex 0, so Length and Closed
-            // differ from the source.
+            // The copy gets the vertices, length and vIndex, so Length and Closed
+            // match the source.
             entCoupledBeam duplicated = new entCoupledBeam(numVertices, color, modelLength);
             duplicated.vertices = (float[,])vertices.Clone();
             duplicated.vertices2D = (float[,])vertices2D.Clone();
+            duplicated.length = length;
+            duplicated.vIndex = vIndex;
             return duplicated;
         }
 
