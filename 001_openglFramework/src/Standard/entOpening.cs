@@ -24,6 +24,7 @@ namespace openglFramework.Standard
         {
             // Used as the OpenGL line width when drawing.
             this.weight = weight;
+            this.colorEdges = colorEdges;
 
             //We initialize the number of vertices of the shape.
             switch (shape)
