@@ -31,7 +31,7 @@ namespace openglFramework.Standard
 			this.shape=shape;
 			angle=angle*(float)Math.PI/180.0f;
 			// Each quad face takes four vertices: l and t have two faces, b three, c eight, r
-			// four. Other characters leave points at 0.
+			// four. Other characters keep only the web, one face of four.
 			switch(shape)
 			{
 				case 'l': points=8;	break;
@@ -40,7 +40,8 @@ namespace openglFramework.Standard
 				case 'c': points=32; break;
 				case 'r': points=16; break;
 				//Unused
-				case 's':			break;
+				case 's':
+				default: points=4;	break;
 			}
 			vertices=new float[points,3];
 			vertices2D=new float[points,2];
