@@ -683,6 +683,12 @@ namespace openglFramework.Standard
 				vertices[3, 0] = a;
 				vertices[3, 1] = b;
 				vertices[3, 2] = c;
+				for (int i = 0; i < points; i++)
+				{
+					normals[i, 0] = -normals[i, 0];
+					normals[i, 1] = -normals[i, 1];
+					normals[i, 2] = -normals[i, 2];
+				}
 			}
 			else
 			{
@@ -697,13 +703,11 @@ namespace openglFramework.Standard
 		public override void DrawForSelection(Color indexMappedColor)
 		{
 			gl.Color3ub(indexMappedColor.R, indexMappedColor.G, indexMappedColor.B);
-			gl.Begin(gl.QUADS);
-			// Only the four original corners are drawn, so selection picks the whole panel
-			// footprint.
-			gl.Vertex3f(vertices[0,0], vertices[0,1], vertices[0,2]);
-			gl.Vertex3f(vertices[1,0], vertices[1,1], vertices[1,2]);
-			gl.Vertex3f(vertices[2,0], vertices[2,1], vertices[2,2]);
-			gl.Vertex3f(vertices[3,0], vertices[3,1], vertices[3,2]);
+			gl.Begin(curved ? gl.QUAD_STRIP : gl.QUADS);
+			// All stored vertices are drawn with the same layout as Draw, so selection picks the
+			// whole panel.
+			for(int i=0;i<points;i++)
+				gl.Vertex3f(vertices[i,0], vertices[i,1], vertices[i,2]);
 			gl.End();
 		}
 
