@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.ComponentModel;
+using System.Globalization;
 using System.Collections;
 using System.Windows.Forms;
 using System.Drawing;
@@ -928,7 +929,7 @@ namespace openglFramework
                         case 'N':
                             s = tr.ReadLine();
                             str = s.Split(new char[] {' '}, StringSplitOptions.RemoveEmptyEntries);
-                            msm.shininess = float.Parse(str[1]);
+                            msm.shininess = float.Parse(str[1], CultureInfo.InvariantCulture);
                             // An Ns value of 1000 maps to 1.0.
                             msm.shininess = msm.shininess / 1000.0f;
                             break;
@@ -973,9 +974,9 @@ namespace openglFramework
         {
             string[] str = s.Split(new char[] {' '}, StringSplitOptions.RemoveEmptyEntries);
 
-            val[0] = float.Parse(str[1]);
-            val[1] = float.Parse(str[2]);
-            val[2] = float.Parse(str[3]);
+            val[0] = float.Parse(str[1], CultureInfo.InvariantCulture);
+            val[1] = float.Parse(str[2], CultureInfo.InvariantCulture);
+            val[2] = float.Parse(str[3], CultureInfo.InvariantCulture);
         }
 
         protected bool ReadBinarySTL(string fileName)

@@ -6,6 +6,7 @@ using System.Drawing;
 using System.Diagnostics;
 using System.Drawing.Imaging;
 using System.ComponentModel;
+using System.Globalization;
 
 namespace openglFramework.Standard
 {
@@ -142,9 +143,9 @@ namespace openglFramework.Standard
 			spaceIndex1 = s.IndexOf(' ');
 			spaceIndex2 = s.IndexOf(' ', spaceIndex1 + 1);
 
-			x = float.Parse(s.Substring(0, spaceIndex1));
-			y = float.Parse(s.Substring(spaceIndex1 + 1, spaceIndex2 - spaceIndex1 - 1));
-			z = float.Parse(s.Substring(spaceIndex2));
+			x = float.Parse(s.Substring(0, spaceIndex1), CultureInfo.InvariantCulture);
+			y = float.Parse(s.Substring(spaceIndex1 + 1, spaceIndex2 - spaceIndex1 - 1), CultureInfo.InvariantCulture);
+			z = float.Parse(s.Substring(spaceIndex2), CultureInfo.InvariantCulture);
 
 			vertices[vIndex, 0] = x;
 			vertices[vIndex, 1] = y;
@@ -165,9 +166,9 @@ namespace openglFramework.Standard
 			spaceIndex1 = s.IndexOf(' ');
 			spaceIndex2 = s.IndexOf(' ', spaceIndex1 + 1);
 			
-			u = float.Parse(s.Substring(0, spaceIndex1));
-			v = float.Parse(s.Substring(spaceIndex1 + 1, spaceIndex2 - spaceIndex1 - 1));
-			w = float.Parse(s.Substring(spaceIndex2));
+			u = float.Parse(s.Substring(0, spaceIndex1), CultureInfo.InvariantCulture);
+			v = float.Parse(s.Substring(spaceIndex1 + 1, spaceIndex2 - spaceIndex1 - 1), CultureInfo.InvariantCulture);
+			w = float.Parse(s.Substring(spaceIndex2), CultureInfo.InvariantCulture);
 			
 			vertexNormals[nIndex, 0] = u;
 			vertexNormals[nIndex, 1] = v;
