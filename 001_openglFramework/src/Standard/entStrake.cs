@@ -27,6 +27,7 @@ namespace openglFramework.Standard
 		/// </summary>
 		public entStrake(float[] p1, float[] p2, float[] p3, float[] p4, float radius, Color color, Color colorEdges):base(color)
 		{
+			this.colorEdges=colorEdges;
 			// The sign of radius selects which side of the panel the arc bulges to; the magnitude
 			// is used from here on.
 			int sign = Math.Sign(radius);
@@ -137,6 +138,7 @@ namespace openglFramework.Standard
 		/// </summary>
 		public entStrake(float[] p1, float[] p2, float[] p3, float[] p4, float height, float transition, Color color, Color colorEdges):base(color)
 		{
+			this.colorEdges=colorEdges;
 			curved=false;
 			normal = Vector.Normal(p1, p2, p4);
 			Vector.Normalize(ref normal);
@@ -312,6 +314,7 @@ namespace openglFramework.Standard
 		/// </summary>
 		public entStrake(float[] p1, float[] p2, float[] p3, float[] p4, float height, int steps, float angle, Color color, Color colorEdges):base(color)
 		{
+			this.colorEdges=colorEdges;
 			curved=false;
 			normal = Vector.Normal(p1, p2, p4);
 			Vector.Normalize(ref normal);
