@@ -157,11 +157,11 @@ namespace openglFramework
 			// closest palette entry.
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine(((float)p1[0]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p1[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine(((float)p1[1]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p1[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine(((float)p1[2]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p1[2].ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void WriteLINE(float x1,float y1,float z1,float x2,float y2,float z2,Color realColor,System.IO.TextWriter tw)
@@ -249,31 +249,31 @@ namespace openglFramework
 			tw.WriteLine(" 62");
 			tw.WriteLine(BestMatch(realColor));
 			tw.WriteLine(" 10");
-			tw.WriteLine(((float)p1[0]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p1[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 20");
-			tw.WriteLine(((float)p1[1]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p1[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 30");
-			tw.WriteLine(((float)p1[2]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p1[2].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 11");
-			tw.WriteLine(((float)p2[0]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p2[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 21");
-			tw.WriteLine(((float)p2[1]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p2[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 31");
-			tw.WriteLine(((float)p2[2]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p2[2].ToString(CultureInfo.InvariantCulture));
 			
 			tw.WriteLine(" 12");
-			tw.WriteLine(((float)p3[0]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p3[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 22");
-			tw.WriteLine(((float)p3[1]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p3[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 32");
-			tw.WriteLine(((float)p3[2]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p3[2].ToString(CultureInfo.InvariantCulture));
 			
 			tw.WriteLine(" 13");
-			tw.WriteLine(((float)p4[0]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p4[0].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 23");
-			tw.WriteLine(((float)p4[1]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p4[1].ToString(CultureInfo.InvariantCulture));
 			tw.WriteLine(" 33");
-			tw.WriteLine(((float)p4[2]).ToString(CultureInfo.InvariantCulture));
+			tw.WriteLine(p4[2].ToString(CultureInfo.InvariantCulture));
 		}
 
 		public void WritePOLYLINE(float[,] points,Color realColor,System.IO.TextWriter tw)

@@ -765,8 +765,7 @@ namespace openglFramework
                                 indexOf = s.IndexOf(' ');
                                 if(indexOf != -1)
                                 {
-                                    string name = s.Substring(indexOf+1);
-                                    mh.Name = name;
+                                    mh.Name = s.Substring(indexOf+1);
                                 }
                                 break;
                             case 'f':
@@ -1159,10 +1158,9 @@ namespace openglFramework
                 bw.Write(hc);
 
                 // Now print out the number of triangles
-                Int32 numTriangles = nTriangles;
                 // This total must equal the number of 50-byte records the entities write below, or
                 // readers that trust the count will misread the file.
-                bw.Write(numTriangles);
+                bw.Write(nTriangles);
                 
                 foreach(EntityProfessional ep in entities)
                 {

@@ -1088,8 +1088,8 @@ namespace openglFramework
       // Draw plot within chart area
       float plotX = x-width;
       float plotY = y;
-      float xRange = (float)Math.Abs(chart.chaXMax - chart.chaXMin);
-      float yRange = (float)Math.Abs(chart.chaYMax - chart.chaYMin);
+      float xRange = Math.Abs(chart.chaXMax - chart.chaXMin);
+      float yRange = Math.Abs(chart.chaYMax - chart.chaYMin);
       float xMultiplier = 0;
       float yMultiplier = 0;
       // A zero range leaves the multiplier at 0, so every point collapses onto the chart's left or
@@ -1122,7 +1122,7 @@ namespace openglFramework
             }
             // pX =   plotX + (XValue - chaXMin)* mHor
             float pX = plotX + (xValue - chart.chaXMin) * xMultiplier;
-            float pY = (float)(plotY + (plot.yValues[ii] - chart.chaYMin) * yMultiplier);
+            float pY = plotY + (plot.yValues[ii] - chart.chaYMin) * yMultiplier;
             gl.Vertex3f(pX, pY, zLabels + 1);
           }
           gl.End();

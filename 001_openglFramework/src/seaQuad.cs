@@ -30,8 +30,7 @@ namespace openglFramework
 
         public void Draw()
         {
-            // 7 is the OpenGL quads primitive mode.
-            OpenGL.gl.Begin(7);
+            OpenGL.gl.Begin(OpenGL.gl.GL_QUADS);
             OpenGL.gl.TexCoord2f(0f, 0f);
             OpenGL.gl.Vertex3f(this.vertices[0, 0], this.vertices[0, 1], this.vertices[0, 2]);
             OpenGL.gl.TexCoord2f(0f, 1f);

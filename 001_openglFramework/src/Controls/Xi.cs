@@ -289,8 +289,7 @@ namespace openglFramework.Controls
                 FileStream stream = (FileStream) this.openFileDialog1.OpenFile();
                 byte[] buffer = new byte[stream.Length];
                 stream.Read(buffer, 0, (int) stream.Length);
-                Encoding uTF8 = Encoding.UTF8;
-                this.tokenizer.data = uTF8.GetString(buffer);
+                this.tokenizer.data = Encoding.UTF8.GetString(buffer);
                 this.richTextBox2.Text = this.tokenizer.data;
                 stream.Close();
                 // Clearing the tokenized flag and resetting the caption returns the data view to

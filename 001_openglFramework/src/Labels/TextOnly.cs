@@ -52,7 +52,7 @@ namespace openglFramework.Labels
             OpenGL.gl.GetIntegerv( OpenGL.gl.VIEWPORT, viewport );
 
             double outX = 0, outY = 0, outZ = 0;
-            if (OpenGL.glu.Project( x, y, z, modelView, projection, viewport, out outX, out outY, out outZ) == (int)OpenGL.gl.FALSE)
+            if (OpenGL.glu.Project( x, y, z, modelView, projection, viewport, out outX, out outY, out outZ) == OpenGL.gl.FALSE)
             {
                 System.Diagnostics.Debug.WriteLine( "gluProject failed." );
             }

@@ -128,7 +128,7 @@ namespace openglFramework.Standard
 		  float angle;
 		  for(int index=0;index<n+1;index++)
 		  {
-			  angle = (float)startAng + index*itAngle/n;
+			  angle = startAng + index*itAngle/n;
 			  // Keeps the angle within one turn after passing 2*PI; cos and sin give the same
 			  // point either way.
 			  if(angle>2*Math.PI)

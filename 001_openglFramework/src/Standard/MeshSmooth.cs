@@ -263,13 +263,11 @@ namespace openglFramework.Standard
 		
 		private int CountSlashes(string s)
 		{
-			char c;
 			int nSlashes;
 			
 			nSlashes = 0;
-			foreach (char item1 in s)
+			foreach (char c in s)
 			{
-				c = item1;
 				if (c == '/')
 				nSlashes = nSlashes + 1;
 			}
@@ -289,11 +287,10 @@ namespace openglFramework.Standard
 		public void SetMaterial(MeshSmoothMaterial mat)
 		{
 			// Diffuse components in 0..1 are scaled to bytes; 0.5 becomes 127 through truncation.
-			System.Drawing.Color c = System.Drawing.Color.FromArgb(255, 
+			color = System.Drawing.Color.FromArgb(255, 
 				(int) (mat.diffuse[0] * 255),
 				(int) (mat.diffuse[1] * 255),
 				(int) (mat.diffuse[2] * 255));
-			color = c;
 			if (mat.texture != null)
 			{
 				hasTexture = true;
@@ -632,9 +629,7 @@ namespace openglFramework.Standard
 			
 			// Signed: positive when the corners run counterclockwise seen from +z. Example:
 			// (0,0),(1,0),(0,1) gives 0.5; swapping two corners gives -0.5.
-			float area = (x0 * (y1 - y2) + x1 * (y2 - y0) + x2 * (y0 - y1)) / 2;
-			
-			return area;
+			return (x0 * (y1 - y2) + x1 * (y2 - y0) + x2 * (y0 - y1)) / 2;
 		}
 		
 		public void CalculateNormals()

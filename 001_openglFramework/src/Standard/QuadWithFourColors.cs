@@ -157,18 +157,18 @@ namespace openglFramework.Standard
             Geometry.Vector.Normalize(ref normals);
 
             //First triangle
-            bw.Write((float)normals[0]);
-            bw.Write((float)normals[1]);
-            bw.Write((float)normals[2]);
-            bw.Write((float)vertices[0, 0]);
-            bw.Write((float)vertices[0, 1]);
-            bw.Write((float)vertices[0, 2]);
-            bw.Write((float)vertices[1, 0]);
-            bw.Write((float)vertices[1, 1]);
-            bw.Write((float)vertices[1, 2]);
-            bw.Write((float)vertices[2, 0]);
-            bw.Write((float)vertices[2, 1]);
-            bw.Write((float)vertices[2, 2]);
+            bw.Write(normals[0]);
+            bw.Write(normals[1]);
+            bw.Write(normals[2]);
+            bw.Write(vertices[0, 0]);
+            bw.Write(vertices[0, 1]);
+            bw.Write(vertices[0, 2]);
+            bw.Write(vertices[1, 0]);
+            bw.Write(vertices[1, 1]);
+            bw.Write(vertices[1, 2]);
+            bw.Write(vertices[2, 0]);
+            bw.Write(vertices[2, 1]);
+            bw.Write(vertices[2, 2]);
             short c = 0;
             // Packs the 16-bit STL attribute word as 5 bits each of B, G and R. For example,
             // R=255, G=128, B=0 gives 31 + (15<<5) = 511. Only the base color is written; the
@@ -180,15 +180,15 @@ namespace openglFramework.Standard
             bw.Write(normals[0]);
             bw.Write(normals[1]);
             bw.Write(normals[2]);
-            bw.Write((float)vertices[0, 0]);
-            bw.Write((float)vertices[0, 1]);
-            bw.Write((float)vertices[0, 2]);
-            bw.Write((float)vertices[2, 0]);
-            bw.Write((float)vertices[2, 1]);
-            bw.Write((float)vertices[2, 2]);
-            bw.Write((float)vertices[3, 0]);
-            bw.Write((float)vertices[3, 1]);
-            bw.Write((float)vertices[3, 2]);
+            bw.Write(vertices[0, 0]);
+            bw.Write(vertices[0, 1]);
+            bw.Write(vertices[0, 2]);
+            bw.Write(vertices[2, 0]);
+            bw.Write(vertices[2, 1]);
+            bw.Write(vertices[2, 2]);
+            bw.Write(vertices[3, 0]);
+            bw.Write(vertices[3, 1]);
+            bw.Write(vertices[3, 2]);
             bw.Write(c);
         }
 

@@ -433,7 +433,7 @@ namespace openglFramework.Standard
             // 5-9, red in 0-4, all scaled from 0-255 to 0-31. For example, R=255, G=128, B=0 gives
             // red 31, green 15 (128*31/255 truncated) and blue 0, so the value is 15<<5 + 31 =
             // 511. Bit 15 is always left clear.
-            value = (short)((((int)(color.B * 31 / 255)) << 10) + (((int)(color.G * 31 / 255)) << 5) + ((int)(color.R * 31 / 255)));
+            value = (short)(((color.B * 31 / 255) << 10) + ((color.G * 31 / 255) << 5) + (color.R * 31 / 255));
             bw.Write(value);
         }
         /// <summary>
