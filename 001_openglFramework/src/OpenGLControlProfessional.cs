@@ -706,14 +706,14 @@ namespace openglFramework
                 {
                     ArrayList materials = new ArrayList();
                                 
-                    ArrayList stls = new ArrayList();
+                    ArrayList meshes = new ArrayList();
                     // Tally the number of triangles total
                     int t=0;
 
                     // Add a default one
-                    stls.Add(new MeshSmooth(MeshSmooth.normalAveragingType.AveragedByAngle, false, Color.Black));                   
+                    meshes.Add(new MeshSmooth(MeshSmooth.normalAveragingType.AveragedByAngle, false, Color.Black));                   
                     // Any faces that come before the first group go into this default mesh.
-                    MeshSmooth mh = (MeshSmooth)stls[0];
+                    MeshSmooth mh = (MeshSmooth)meshes[0];
 
                     int c;
                     // First pass: only counts vertices, normals and faces for each group, so that
@@ -758,7 +758,7 @@ namespace openglFramework
                                 if(mh.nTriangles > 0)
                                 {
                                     mh = new MeshSmooth();
-                                    stls.Add(mh);
+                                    meshes.Add(mh);
                                 }
 
                                 s = tr.ReadLine();
@@ -787,10 +787,10 @@ namespace openglFramework
                     int vertexScan = 0;
                     int normalScan = 0;
 
-                    if(stls.Count > 0)
+                    if(meshes.Count > 0)
                     {
                         int ii = 0;
-                        MeshSmooth current = (MeshSmooth)stls[ii];
+                        MeshSmooth current = (MeshSmooth)meshes[ii];
                         // Allocate array memory
                         current.AllocateMemory();
 
@@ -824,7 +824,7 @@ namespace openglFramework
                                     if(current.IsCompleted)
                                     {
                                         ii++;
-                                        current = (MeshSmooth)stls[ii];
+                                        current = (MeshSmooth)meshes[ii];
                                         current.AllocateMemory();
 
                                         // Reset the color assignment
@@ -836,8 +836,8 @@ namespace openglFramework
                                         // starts at an offset of 100.
                                         if(ii > 0)
                                         {
-                                            vertexScan += ((MeshSmooth)stls[ii-1]).nVertices;
-                                            normalScan += ((MeshSmooth)stls[ii-1]).nNormals;
+                                            vertexScan += ((MeshSmooth)meshes[ii-1]).nVertices;
+                                            normalScan += ((MeshSmooth)meshes[ii-1]).nNormals;
                                         }
                                     }
                                     break;
@@ -873,7 +873,7 @@ namespace openglFramework
                     }
 
                     // Add the entities
-                    foreach(MeshSmooth oe in stls)
+                    foreach(MeshSmooth oe in meshes)
                         if(oe.nTriangles > 0)
                             AddEntity(oe);
 

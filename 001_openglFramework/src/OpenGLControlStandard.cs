@@ -493,7 +493,7 @@ namespace openglFramework
               gl.ReadPixels((int)x2 - pickBoxSize / 2, (int)y2 - pickBoxSize, 
                              pickBoxSize, pickBoxSize, gl.GL_RGBA, gl.GL_UNSIGNED_BYTE, pixels);
               int i = 0;
-              int current_min_depth = 100;
+              int current_min_group = 100;
               int current_min_index = 0;
               while (i < point_size)
               {
@@ -501,9 +501,9 @@ namespace openglFramework
                 // the smallest nonzero group under the cursor wins. Starting at 100 leaves the
                 // result at index 0 and depth 100 when no pixel has alpha below 100, and that
                 // matches no case below, so nothing is toggled.
-                if (pixels[i + 3] < current_min_depth)
+                if (pixels[i + 3] < current_min_group)
                 {
-                  current_min_depth = pixels[i+3];
+                  current_min_group = pixels[i+3];
                   // The index is rebuilt little-endian from the colour bytes. For example R=5,
                   // G=1, B=0 gives 5 + 256 = 261.
                   current_min_index = pixels[i] + (pixels[i+1] << 8) + (pixels[i+2] << 16);
@@ -515,7 +515,7 @@ namespace openglFramework
                 // Each case number must match the alpha value that DrawModelForBackBuffer writes
                 // for that group. Reordering either side silently selects entities from the wrong
                 // collection.
-                switch (current_min_depth)
+                switch (current_min_group)
                 {
                   // Each hit toggles the entity rather than setting it, so Ctrl-clicking the same
                   // part twice deselects it.
@@ -573,7 +573,7 @@ namespace openglFramework
               byte[] pixels = new byte[point_size];
               gl.ReadPixels((int)x1, (int)y1, width, height, gl.GL_RGBA, gl.GL_UNSIGNED_BYTE, pixels);
               int i = 0;
-              int current_min_depth = 100;
+              int current_min_group = 100;
               int current_min_index = 0;
               while (i < point_size)
               {
@@ -582,11 +582,11 @@ namespace openglFramework
                 // carry a larger alpha.
                 if (pixels[i + 3] < (model.number_of_entity_groups + 1))  //record eye depth instead of color index
                 {
-                  current_min_depth = pixels[i+3];
+                  current_min_group = pixels[i+3];
                   current_min_index = pixels[i] + (pixels[i+1] << 8) + (pixels[i+2] << 16);
                   try
                   {
-                    switch (current_min_depth)
+                    switch (current_min_group)
                     {
                       case 1: temp_entity = (Entity)model.points.entities[current_min_index]; 
                               temp_entity.Selected = !temp_entity.Selected; break;

@@ -533,11 +533,11 @@ namespace openglFramework.Controls
             Element clear;
             Element root, left, right;
 
-            Element first = ((Element)code.elements[code.current]);
-            Element last = first.a1.element;
+            Element end = ((Element)code.elements[code.current]);
+            Element beginning = end.a1.element;
             bool stop = false;
             // start is the first element after the beginning sentinel.
-            int start = (code.elements.IndexOf(last) + 1);
+            int start = (code.elements.IndexOf(beginning) + 1);
 
             int n = start;
             int leftType = 0;
@@ -553,9 +553,9 @@ namespace openglFramework.Controls
                     // "operation". Both sentinels are removed, and the cursor then points at that
                     // root.
                     clear = ((Element)code.elements[(n - 1)]);
-                    code.elements.Remove(last);
-                    code.elements.Remove(first);
-                    first = clear;
+                    code.elements.Remove(beginning);
+                    code.elements.Remove(end);
+                    end = clear;
                     stop = true;
                 }
                 else if (((Element)code.elements[n]).name == "operator")
@@ -702,7 +702,7 @@ namespace openglFramework.Controls
                     else n++;
                 }
             }
-            return code.elements.IndexOf(first);
+            return code.elements.IndexOf(end);
         }
         /// <summary>
         /// Records the column and message and sets state to -1, which ends both parse loops.

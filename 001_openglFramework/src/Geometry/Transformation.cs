@@ -28,22 +28,22 @@ namespace openglFramework.Geometry
             // plane. Collinear points give a zero normal and NaN rows after Normalize.
             double[] q_21 = Vector.Subtract(q2, q1);
             double[] q_31 = Vector.Subtract(q3, q1);
-            double[] x;
-            double[] y = Vector.Cross(q_21, q_31);
-            x = Vector.Cross(y, q_21);
+            double[] yAxis;
+            double[] zAxis = Vector.Cross(q_21, q_31);
+            yAxis = Vector.Cross(zAxis, q_21);
             Vector.Normalize(ref q_21);
-            Vector.Normalize(ref x);
-            Vector.Normalize(ref y);
+            Vector.Normalize(ref yAxis);
+            Vector.Normalize(ref zAxis);
             R = new double[3, 3];
             R[0, 0] = q_21[0];
             R[0, 1] = q_21[1];
             R[0, 2] = q_21[2];
-            R[1, 0] = x[0];
-            R[1, 1] = x[1];
-            R[1, 2] = x[2];
-            R[2, 0] = y[0];
-            R[2, 1] = y[1];
-            R[2, 2] = y[2];
+            R[1, 0] = yAxis[0];
+            R[1, 1] = yAxis[1];
+            R[1, 2] = yAxis[2];
+            R[2, 0] = zAxis[0];
+            R[2, 1] = zAxis[1];
+            R[2, 2] = zAxis[2];
             // T is -R·q1, so Apply maps q1 to 0, and R's rows are expressed in the frame's
             // axes.
             T = new double[]{

@@ -80,16 +80,16 @@ namespace openglFramework.Iges
 		//------------------------------------------------------------------
 		public override void WriteDataEntry(TextWriter tw, ref int lineCount)
 		{
-			int structureAssociation;
+			int colorPointer;
 			// A negative value points to another entity, here the first child: the colour entity
 			// added in CreateChildren. CreateChildren must run before this.
-			if (children == null) structureAssociation = 0;
-			else structureAssociation = - GetChildren(0).EntityID;
+			if (children == null) colorPointer = 0;
+			else colorPointer = - GetChildren(0).EntityID;
 
 			WriteFormattedDataEntry(tw,
 				parameterLineIndex,
 				0, 0, 0, 0, 0, 0,
-				lineCount, 0, structureAssociation, 0
+				lineCount, 0, colorPointer, 0
 				);
 			// Each directory entry takes two lines in the IGES data section.
 			lineCount += 2;

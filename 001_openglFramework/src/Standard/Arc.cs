@@ -253,11 +253,11 @@ namespace openglFramework.Standard
 		/// </summary>
 		protected Transformation AutocadECS(double[] N)
 		{
-			double[] Zw1={0, 1, 0}, Zw2={0, 0, 1}, xAxis, yAxis, origin = {0, 0, 0};
+			double[] worldY={0, 1, 0}, worldZ={0, 0, 1}, xAxis, yAxis, origin = {0, 0, 0};
 			if(Math.Abs(N[0])<1.0/64 && Math.Abs(N[1])<1.0/64)
-				xAxis = Vector.Cross(Zw1, N);
+				xAxis = Vector.Cross(worldY, N);
 			else
-				xAxis = Vector.Cross(Zw2, N);
+				xAxis = Vector.Cross(worldZ, N);
 			Vector.Normalize(ref xAxis);
 			yAxis = Vector.Cross(N, xAxis);
 			Vector.Normalize(ref yAxis); 
