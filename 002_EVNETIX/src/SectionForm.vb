@@ -25,7 +25,7 @@ Public Class SectionForm
 
     End Sub
 
-    Private Sub ChartForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SectionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         pcbPreview.Dock = DockStyle.Fill
         pcbPreview.BackColor = Color.White
@@ -117,7 +117,7 @@ Public Class SectionForm
 
     End Sub
 
-    Private Sub ChartForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
+    Private Sub SectionForm_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
 
         tltChart.SetToolTip(pcbPreview, ToolTipText)
 

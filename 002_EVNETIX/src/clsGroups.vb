@@ -52,19 +52,19 @@ Imports System.Collections
     ''' </summary>
     Public Function GetElementsByGroupIDs(ByVal Groups As clsEntities)
         'Devolve os Elementos Que Pertencem a Grupos
-        Dim aa As New clsEntities
+        Dim elementIds As New clsEntities
 
         For Each el As strQuad In Project.Elements
             Dim i As Integer = -1
             For Each a As Integer In Groups
                 i += 1
                 If el.IDGroup = a Then
-                    aa.Add(el.ID)
+                    elementIds.Add(el.ID)
                     Exit For
                 End If
             Next
         Next
-        Return aa
+        Return elementIds
     End Function
 
     Public Function CheckViewGroups() As Integer

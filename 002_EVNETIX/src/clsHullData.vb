@@ -91,7 +91,7 @@ Imports EVNETIX.modStrings
 ' Any read failure lands here. Closing file 1 keeps the next FileOpen on that number from failing.
 ' Callers get Nothing rather than True.
 err_AddHullFileToProject:
-        MsgBox("Error reading hull data. Check file format.", 16, "AddHullFile")
+        MsgBox("Error reading hull data. Check file format.", MsgBoxStyle.Critical, "AddHullFile")
         FileClose(1)
         Exit Function
     End Function
@@ -141,7 +141,7 @@ err_AddHullFileToProject:
         FileClose(1)
         Return True
 err_ExportHullFile:
-        MsgBox("Error writing hull data.", 16, "ExportHullFile")
+        MsgBox("Error writing hull data.", MsgBoxStyle.Critical, "ExportHullFile")
         FileClose(1)
     End Function
 

@@ -67,7 +67,7 @@ Error_Handler:
         ' colour and drawing goes on.
         On Error GoTo Error_Handler
 
-        Dim testMICO As clsPoint = Project.Points
+        Dim projectPoints As clsPoint = Project.Points
         Dim actView As clsView
         Dim actPointColor As System.Drawing.Color
         Dim actEdgeColor As System.Drawing.Color
@@ -118,9 +118,9 @@ Error_Handler:
                 '   Färbung nach Front
                 If iPropID >= 0 Then
 
-                    Dim iR As Double
-                    Dim iG As Double
                     Dim iB As Double
+                    Dim iG As Double
+                    Dim iR As Double
                     Dim iPoints As Integer = 0
                     Dim iProps As Integer
                     Dim proGrid As Double
@@ -156,34 +156,34 @@ Error_Handler:
                     ' and 255.
                     If actWert < 1 Then
 
-                        iB = 0
+                        iR = 0
                         iG = CInt((actWert) * 255)
-                        iR = 255
+                        iB = 255
 
                     ElseIf actWert < 2 Then
 
-                        iB = 0
+                        iR = 0
                         iG = 255
-                        iR = CInt((2 - actWert) * 255)
+                        iB = CInt((2 - actWert) * 255)
 
                     ElseIf actWert < 3 Then
 
-                        iB = CInt((actWert - 2) * 255)
+                        iR = CInt((actWert - 2) * 255)
                         iG = 255
-                        iR = 0
+                        iB = 0
 
                     Else
 
-                        iB = 255
+                        iR = 255
                         iG = CInt((4 - actWert) * 255)
-                        iR = 0
+                        iB = 0
 
                     End If
 
-                    ' Color.FromArgb takes red, green, blue, so iB fills red and iR fills blue:
+                    ' Color.FromArgb takes red, green, blue:
                     ' actWert 0 gives (0,0,255), 1 gives (0,255,255), 2 gives (0,255,0), 3 gives
                     ' (255,255,0), 4 gives (255,0,0).
-                    actPointColor = Color.FromArgb(iB, iG, iR)
+                    actPointColor = Color.FromArgb(iR, iG, iB)
 
                     '-----------------
                     '   Zeichne Panels
@@ -201,9 +201,9 @@ Error_Handler:
                 ElseIf iPoiPropID >= 0 Then
 
                     Dim actPoint As strPoint
-                    Dim iR As Double
-                    Dim iG As Double
                     Dim iB As Double
+                    Dim iG As Double
+                    Dim iR As Double
                     Dim proGrid As Double
 
                     For iConvert = 0 To 3
@@ -247,35 +247,35 @@ Error_Handler:
 
                         If actWert < 1 Then
 
-                            iB = 0
+                            iR = 0
                             iG = CInt((actWert) * 255)
-                            iR = 255
+                            iB = 255
 
                         ElseIf actWert < 2 Then
 
-                            iB = 0
+                            iR = 0
                             iG = 255
-                            iR = CInt((2 - actWert) * 255)
+                            iB = CInt((2 - actWert) * 255)
 
                         ElseIf actWert < 3 Then
 
-                            iB = CInt((actWert - 2) * 255)
+                            iR = CInt((actWert - 2) * 255)
                             iG = 255
-                            iR = 0
+                            iB = 0
 
                         Else
 
-                            iB = 255
+                            iR = 255
                             ' Values beyond the legend end give actWert over 4; the clamp keeps
                             ' green at 0, since FromArgb rejects negative components.
                             iG = Math.Max(CInt((4 - actWert) * 255), 0)
-                            iR = 0
+                            iB = 0
 
                         End If
 
                         ' Corner colours are stored in Pt1..Pt4 order, the order both four-colour
                         ' overloads read them in.
-                        quadPointColor(iConvert) = Color.FromArgb(iB, iG, iR)
+                        quadPointColor(iConvert) = Color.FromArgb(iR, iG, iB)
 
                     Next iConvert
 
@@ -366,7 +366,7 @@ Error_Handler:
 
         '-----------------
         '   Setzen der Eigenschaften
-        testMICO = Nothing
+        projectPoints = Nothing
 
         Exit Sub
 
@@ -379,22 +379,22 @@ Error_Handler:
     ''' </summary>
     Private Sub AddQuad(ByVal actQuad As strQuad, ByVal quadColor As System.Drawing.Color, ByVal quadEdgesColor As System.Drawing.Color)
 
-        Dim testMICO As clsPoint = Project.Points
+        Dim projectPoints As clsPoint = Project.Points
         ' Panels are only appended here; unlike HullLines, nothing in this module clears this list
         ' before a redraw.
         Dim mdlEntites As ArrayList = actOpenGL.openGLControl1.model.panels.entities
 
-        mdlEntites.Add(New openglFramework.Standard.Quad(New Single() {testMICO.Item(actQuad.Pt1 - 1).X, testMICO.Item(actQuad.Pt1 - 1).Y, testMICO.Item(actQuad.Pt1 - 1).Z}, 
-                                          New Single() {testMICO.Item(actQuad.Pt2 - 1).X, testMICO.Item(actQuad.Pt2 - 1).Y, testMICO.Item(actQuad.Pt2 - 1).Z}, 
-                                          New Single() {testMICO.Item(actQuad.Pt3 - 1).X, testMICO.Item(actQuad.Pt3 - 1).Y, testMICO.Item(actQuad.Pt3 - 1).Z}, 
-                                          New Single() {testMICO.Item(actQuad.Pt4 - 1).X, testMICO.Item(actQuad.Pt4 - 1).Y, testMICO.Item(actQuad.Pt4 - 1).Z}, 
+        mdlEntites.Add(New openglFramework.Standard.Quad(New Single() {projectPoints.Item(actQuad.Pt1 - 1).X, projectPoints.Item(actQuad.Pt1 - 1).Y, projectPoints.Item(actQuad.Pt1 - 1).Z}, 
+                                          New Single() {projectPoints.Item(actQuad.Pt2 - 1).X, projectPoints.Item(actQuad.Pt2 - 1).Y, projectPoints.Item(actQuad.Pt2 - 1).Z}, 
+                                          New Single() {projectPoints.Item(actQuad.Pt3 - 1).X, projectPoints.Item(actQuad.Pt3 - 1).Y, projectPoints.Item(actQuad.Pt3 - 1).Z}, 
+                                          New Single() {projectPoints.Item(actQuad.Pt4 - 1).X, projectPoints.Item(actQuad.Pt4 - 1).Y, projectPoints.Item(actQuad.Pt4 - 1).Z}, 
                                           quadColor, quadEdgesColor))
 
         actQuad.GetType()
 
         '-----------------
         '   Setzen der Eigenschaften
-        testMICO = Nothing
+        projectPoints = Nothing
 
     End Sub
     ''' <summary>
@@ -402,61 +402,61 @@ Error_Handler:
     ''' </summary>
     Private Sub AddQuad(ByVal actQuad As strQuad, ByVal quadColor() As System.Drawing.Color)
 
-        Dim testMICO As clsPoint = Project.Points
+        Dim projectPoints As clsPoint = Project.Points
         Dim mdlEntites As ArrayList = actOpenGL.openGLControl1.model.panels.entities
 
-        mdlEntites.Add(New openglFramework.Standard.QuadWithFourColors(New Single() {testMICO.Item(actQuad.Pt1 - 1).X, testMICO.Item(actQuad.Pt1 - 1).Y, testMICO.Item(actQuad.Pt1 - 1).Z}, 
-                                                    New Single() {testMICO.Item(actQuad.Pt2 - 1).X, testMICO.Item(actQuad.Pt2 - 1).Y, testMICO.Item(actQuad.Pt2 - 1).Z}, 
-                                                    New Single() {testMICO.Item(actQuad.Pt3 - 1).X, testMICO.Item(actQuad.Pt3 - 1).Y, testMICO.Item(actQuad.Pt3 - 1).Z}, 
-                                                    New Single() {testMICO.Item(actQuad.Pt4 - 1).X, testMICO.Item(actQuad.Pt4 - 1).Y, testMICO.Item(actQuad.Pt4 - 1).Z}, 
+        mdlEntites.Add(New openglFramework.Standard.QuadWithFourColors(New Single() {projectPoints.Item(actQuad.Pt1 - 1).X, projectPoints.Item(actQuad.Pt1 - 1).Y, projectPoints.Item(actQuad.Pt1 - 1).Z}, 
+                                                    New Single() {projectPoints.Item(actQuad.Pt2 - 1).X, projectPoints.Item(actQuad.Pt2 - 1).Y, projectPoints.Item(actQuad.Pt2 - 1).Z}, 
+                                                    New Single() {projectPoints.Item(actQuad.Pt3 - 1).X, projectPoints.Item(actQuad.Pt3 - 1).Y, projectPoints.Item(actQuad.Pt3 - 1).Z}, 
+                                                    New Single() {projectPoints.Item(actQuad.Pt4 - 1).X, projectPoints.Item(actQuad.Pt4 - 1).Y, projectPoints.Item(actQuad.Pt4 - 1).Z}, 
                                                     quadColor(0), quadColor(1), quadColor(2), quadColor(3)))
 
         actQuad.GetType()
 
         '-----------------
         '   Setzen der Eigenschaften
-        testMICO = Nothing
+        projectPoints = Nothing
 
     End Sub
     Private Sub AddQuadMirrorXZ(ByVal actQuad As strQuad, ByVal quadColor() As System.Drawing.Color)
 
-        Dim testMICO As clsPoint = Project.Points
+        Dim projectPoints As clsPoint = Project.Points
         Dim mdlEntites As ArrayList = actOpenGL.openGLControl1.model.panels.entities
 
         ' Negating Y reflects the panel across the XZ plane, which flips its winding, so corners
         ' go in as 1,4,3,2 to keep the same facing; the colours are reordered the same way so each
         ' stays on its own corner.
-        mdlEntites.Add(New openglFramework.Standard.QuadWithFourColors(New Single() {testMICO.Item(actQuad.Pt1 - 1).X, -testMICO.Item(actQuad.Pt1 - 1).Y, testMICO.Item(actQuad.Pt1 - 1).Z}, 
-                                                    New Single() {testMICO.Item(actQuad.Pt4 - 1).X, -testMICO.Item(actQuad.Pt4 - 1).Y, testMICO.Item(actQuad.Pt4 - 1).Z}, 
-                                                    New Single() {testMICO.Item(actQuad.Pt3 - 1).X, -testMICO.Item(actQuad.Pt3 - 1).Y, testMICO.Item(actQuad.Pt3 - 1).Z}, 
-                                                    New Single() {testMICO.Item(actQuad.Pt2 - 1).X, -testMICO.Item(actQuad.Pt2 - 1).Y, testMICO.Item(actQuad.Pt2 - 1).Z}, 
+        mdlEntites.Add(New openglFramework.Standard.QuadWithFourColors(New Single() {projectPoints.Item(actQuad.Pt1 - 1).X, -projectPoints.Item(actQuad.Pt1 - 1).Y, projectPoints.Item(actQuad.Pt1 - 1).Z}, 
+                                                    New Single() {projectPoints.Item(actQuad.Pt4 - 1).X, -projectPoints.Item(actQuad.Pt4 - 1).Y, projectPoints.Item(actQuad.Pt4 - 1).Z}, 
+                                                    New Single() {projectPoints.Item(actQuad.Pt3 - 1).X, -projectPoints.Item(actQuad.Pt3 - 1).Y, projectPoints.Item(actQuad.Pt3 - 1).Z}, 
+                                                    New Single() {projectPoints.Item(actQuad.Pt2 - 1).X, -projectPoints.Item(actQuad.Pt2 - 1).Y, projectPoints.Item(actQuad.Pt2 - 1).Z}, 
                                                     quadColor(0), quadColor(3), quadColor(2), quadColor(1)))
 
         actQuad.GetType()
 
         '-----------------
         '   Setzen der Eigenschaften
-        testMICO = Nothing
+        projectPoints = Nothing
 
     End Sub
     Private Sub AddQuadMirrorXZ(ByVal actQuad As strQuad, ByVal quadColor As System.Drawing.Color, ByVal quadEdgesColor As System.Drawing.Color)
 
-        Dim testMICO As clsPoint = Project.Points
+        Dim projectPoints As clsPoint = Project.Points
         Dim mdlEntites As ArrayList = actOpenGL.openGLControl1.model.panels.entities
 
         ' Same reflection as the four-colour overload: Y is negated and corners are given as
         ' 1,4,3,2 so the mirrored panel keeps the original winding.
-        mdlEntites.Add(New openglFramework.Standard.Quad(New Single() {testMICO.Item(actQuad.Pt1 - 1).X, -testMICO.Item(actQuad.Pt1 - 1).Y, testMICO.Item(actQuad.Pt1 - 1).Z}, 
-                                          New Single() {testMICO.Item(actQuad.Pt4 - 1).X, -testMICO.Item(actQuad.Pt4 - 1).Y, testMICO.Item(actQuad.Pt4 - 1).Z}, 
-                                          New Single() {testMICO.Item(actQuad.Pt3 - 1).X, -testMICO.Item(actQuad.Pt3 - 1).Y, testMICO.Item(actQuad.Pt3 - 1).Z}, 
-                                          New Single() {testMICO.Item(actQuad.Pt2 - 1).X, -testMICO.Item(actQuad.Pt2 - 1).Y, testMICO.Item(actQuad.Pt2 - 1).Z}, 
+        mdlEntites.Add(New openglFramework.Standard.Quad(New Single() {projectPoints.Item(actQuad.Pt1 - 1).X, -projectPoints.Item(actQuad.Pt1 - 1).Y, projectPoints.Item(actQuad.Pt1 - 1).Z}, 
+                                          New Single() {projectPoints.Item(actQuad.Pt4 - 1).X, -projectPoints.Item(actQuad.Pt4 - 1).Y, projectPoints.Item(actQuad.Pt4 - 1).Z}, 
+                                          New Single() {projectPoints.Item(actQuad.Pt3 - 1).X, -projectPoints.Item(actQuad.Pt3 - 1).Y, projectPoints.Item(actQuad.Pt3 - 1).Z}, 
+                                          New Single() {projectPoints.Item(actQuad.Pt2 - 1).X, -projectPoints.Item(actQuad.Pt2 - 1).Y, projectPoints.Item(actQuad.Pt2 - 1).Z}, 
                                           quadColor, quadEdgesColor))
 
         actQuad.GetType()
 
         '-----------------
         '   Setzen der Eigenschaften
-        testMICO = Nothing
+        projectPoints = Nothing
 
     End Sub
     ''' <summary>

@@ -27,8 +27,8 @@ Module modMOLOH
         Dim oneLine As String = ""
         Dim FirstCoord As Boolean = False
         Dim LoadState As String = ""
-        Dim nofoFlinChain As Integer = -1
-        Dim nofoFlinChain2 As Integer = -1
+        Dim panelPropertyIndex As Integer = -1
+        Dim pointPropertyIndex As Integer = -1
 
         ' Loading replaces every collection, so earlier points, elements, properties and groups
         ' are discarded.
@@ -182,17 +182,17 @@ L1:
                     ' The counter advances on every line inside the section, including empty ones.
                     ' So the n-th line, counting from 0, names the n-th point property. It is
                     ' never reset, so a second POIPROPS section continues the numbering.
-                    nofoFlinChain2 += 1
+                    pointPropertyIndex += 1
                     EndNumOfWords = getNumWords(ArrayItem)
                     If Not EndNumOfWords < 1 Then  'coordinates properties... take attr name
-                        Project.PoiProperties.Item(nofoFlinChain2).Description = ArrayItem(0)
+                        Project.PoiProperties.Item(pointPropertyIndex).Description = ArrayItem(0)
                     End If
                 Case "PANPROPS"
                     ' The same positional rule applies to element property names.
-                    nofoFlinChain += 1
+                    panelPropertyIndex += 1
                     EndNumOfWords = getNumWords(ArrayItem)
                     If Not EndNumOfWords < 1 Then  'element properties... take attr name
-                        Project.Properties.Item(nofoFlinChain).Description = ArrayItem(0)
+                        Project.Properties.Item(panelPropertyIndex).Description = ArrayItem(0)
                     End If
             End Select
 111:
