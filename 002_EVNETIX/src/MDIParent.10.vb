@@ -237,19 +237,16 @@ Partial Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' Despite the name, this runs on CellParsing, so e.Value is still the typed text and whatever
-    ''' is put back into e.Value becomes the cell value.
+    ''' Runs on CellParsing, so e.Value is still the typed text and whatever is put back into
+    ''' e.Value becomes the cell value.
     ''' </summary>
-    Private Sub dgvTable_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellParsingEventArgs) Handles dgvTable.CellParsing
+    Private Sub dgvTable_CellParsing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellParsingEventArgs) Handles dgvTable.CellParsing
         'Handles dgvTable.CellParsing
 
 
         If idgvTable = "Hull" Then
-            Dim iRow As Integer = e.RowIndex
-            Dim iCol As Integer = e.ColumnIndex
-            Dim Set_Value As Double = CDbl(e.Value)
             ' The grid's first column is skipped, so grid column 1 maps to hull line index 0.
-            ChangeHullLine(iCol - 1, iRow, Set_Value)
+            ChangeHullLine(e.ColumnIndex - 1, e.RowIndex, CDbl(e.Value))
             Call cmbEntities_SelectedIndexChanged(Nothing, Nothing)
 
             'Check and write to SMI file
@@ -327,11 +324,11 @@ ExitLoop:
 
     ' Mono's grid commits an edit without raising CellParsing, so the typed value is passed on
     ' from CellEndEdit there.
-    Private Sub dgvTable_CellEndEditMono(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvTable.CellEndEdit
+    Private Sub dgvTable_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvTable.CellEndEdit
         If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
         Dim cell As DataGridViewCell = dgvTable.Rows(e.RowIndex).Cells(e.ColumnIndex)
         Dim p As New DataGridViewCellParsingEventArgs(e.RowIndex, e.ColumnIndex, cell.Value, cell.ValueType, cell.InheritedStyle)
-        dgvTable_CellEndEdit(sender, p)
+        dgvTable_CellParsing(sender, p)
         If cell.DataGridView IsNot Nothing Then cell.Value = p.Value
     End Sub
 

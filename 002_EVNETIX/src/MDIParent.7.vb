@@ -258,9 +258,7 @@ Partial Public Class MDIParent
                 Dim cod As strHullFile = New strHullFile
                 For i = 0 To Project.HullFiles.Count - 1
                     cod = Project.HullFiles.HullFile(i)
-                    Dim namcod As String
-                    namcod = cod.Name
-                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, IO.Path.DirectorySeparatorChar, False))
+                    nodCol = nodHul.Nodes.Add(sbExtract(cod.Name, IO.Path.DirectorySeparatorChar, False))
                     nodCol.Tag = "HL/" & i.ToString
                 Next
             End If
@@ -271,9 +269,7 @@ Partial Public Class MDIParent
                 Dim cod As strSMInput = New strSMInput
                 For i = 0 To Project.SMInputFiles.Count - 1
                     cod = Project.SMInputFiles(i)
-                    Dim namcod As String
-                    namcod = cod.Name
-                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, IO.Path.DirectorySeparatorChar, False))
+                    nodCol = nodHul.Nodes.Add(sbExtract(cod.Name, IO.Path.DirectorySeparatorChar, False))
                     nodCol.Tag = "SMI/" & i.ToString
                 Next
             End If
@@ -292,9 +288,7 @@ Partial Public Class MDIParent
                     ' would be nested under the last node added for the previous file.
                     nodHul = nod
                     cod = Project.SMOutputFiles.Item(i)
-                    Dim namcod As String
-                    namcod = cod.Name
-                    nodCol = nodHul.Nodes.Add(sbExtract(namcod, IO.Path.DirectorySeparatorChar, False))
+                    nodCol = nodHul.Nodes.Add(sbExtract(cod.Name, IO.Path.DirectorySeparatorChar, False))
                     nodCol.Tag = "SMO/" & i.ToString
                     ' Only the output file whose index equals iSMO gets GROUPS and property
                     ' children. The other files stay leaves.

@@ -8,12 +8,12 @@ Partial Public Class MDIParent
         AppIsBusy(System.Windows.Forms.Cursors.WaitCursor)
 
         Dim tagParts(), line() As String
-        Dim csl As String
+        Dim tagType As String
         Dim inx As Integer
         Dim doc As XmlDocument
         Dim acForm As MainForm
         Dim bAlready As Boolean
-        Dim actFullPath As String
+        Dim viewDescription As String
 
         If fgExplorer.SelectedNode Is Nothing Then
             AppIsBusy(Cursors.Default)
@@ -28,11 +28,11 @@ Partial Public Class MDIParent
 
             'hent information fra explorerens tag
             tagParts = ParseLine(fgExplorer.SelectedNode.Tag, "/")
-            csl = tagParts(0) 'Object typen ligesom HLN for hull i ten type ***
+            tagType = tagParts(0) 'Object typen ligesom HLN for hull i ten type ***
             line = ParseLine(fgExplorer.SelectedNode.FullPath, "\")
             ' Node tags have the form type/index. The part before the slash picks the action and
             ' the part after it is the index.
-            Select Case csl
+            Select Case tagType
                 ' The hull parent node has no double-click action.
                 Case "HLNode"
                 ' Double-clicking a hull node always adds it to the view rather than toggling it
@@ -86,12 +86,12 @@ Partial Public Class MDIParent
                     ' Convert.ToInt32 throws on a non-numeric index instead of returning 0 as Val
                     ' does.
                     iView = Convert.ToInt32(sbExtract(fgExplorer.SelectedNode.Tag, "/", False))
-                    actFullPath = Project.Views(iView).Description
+                    viewDescription = Project.Views(iView).Description
                     ' Open view forms are matched by caption against the view description. A match
                     ' is focused instead of opening a second window, and with duplicate
                     ' descriptions the first matching form wins.
                     For Each acForm In OpenGLForms
-                        If actFullPath = acForm.Text Then
+                        If viewDescription = acForm.Text Then
                             bAlready = True
                             acForm.Activate()
                             ' The cursor is reset here because Exit Sub skips the reset at the
@@ -116,13 +116,13 @@ Partial Public Class MDIParent
     End Sub
     Private Sub ctmVieDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctmVieDelete.Click
         Application.DoEvents()
-        Dim csl As String
+        Dim tagType As String
         Dim inx As Integer
         With fgExplorer
-            csl = sbExtract(.SelectedNode.Tag, "/", True)
+            tagType = sbExtract(.SelectedNode.Tag, "/", True)
             inx = Val(sbExtract(.SelectedNode.Tag, "/", False))
 
-            If csl = "VI" Then
+            If tagType = "VI" Then
                 If Not Project.Views Is Nothing Then
                     If inx < Project.Views.Count Then
                         iView = inx
@@ -139,20 +139,16 @@ Partial Public Class MDIParent
     End Sub
     Private Sub ctmExpRenActView_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctmVieRename.Click
         Application.DoEvents()
-        Dim csl As String
+        Dim tagType As String
         Dim inx As Integer
         With fgExplorer
-            csl = sbExtract(.SelectedNode.Tag, "/", True)
+            tagType = sbExtract(.SelectedNode.Tag, "/", True)
             inx = Val(sbExtract(.SelectedNode.Tag, "/", False))
 
-            If csl = "VI" Then
+            If tagType = "VI" Then
                 If Not Project.Views Is Nothing Then
-                    Dim vName As String
-                    Dim viewName As String
                     If inx < Project.Views.Count Then
-                        viewName = Project.Views(inx).Description
-                        vName = InputBox("Type in view name.", "Rename View", viewName)
-                        Project.Views(inx).Description = vName
+                        Project.Views(inx).Description = InputBox("Type in view name.", "Rename View", Project.Views(inx).Description)
                     End If
                     RefreshControls()
                     RefreshViewForms()
@@ -443,7 +439,7 @@ Err:
         tslMDIStatus.Text = "Applying view properties, please wait..."
         AppIsBusy(Cursors.WaitCursor)
         Application.DoEvents()
-        Dim csl As String
+        Dim tagType As String
         Dim iID As Integer
         With fgExplorer
 
@@ -456,17 +452,17 @@ Err:
                         Project.Views(iView).PropID = -1
 
                         Dim tmp() As String = ParseLine(.SelectedNode.Tag, "/")
-                        csl = tmp(0)
+                        tagType = tmp(0)
                         iID = Val(sbExtract(.SelectedNode.Tag, "/", False))
 
 
-                        If csl = "IP" Then
+                        If tagType = "IP" Then
                             Project.Views(iView).ColorMode = "Color"
                             SelColButton("Color")
                             Project.Views(iView).PropID = iID
                             Project.Views.RefreshActiveView()
 
-                        ElseIf csl = "IPP" Then
+                        ElseIf tagType = "IPP" Then
                             Project.Views(iView).ColorMode = "Color"
                             SelColButton("Color")
                             Project.Views(iView).PoiPropID = iID

@@ -32,7 +32,6 @@ Module modStrings
         Dim sep As Integer, i As Integer
         Dim staPos As Integer = 1
         Dim endPos As Integer = 1
-        Dim newString As String = ""
 
         If endSeparator < staSeparator Then
             sbExtract = ""
@@ -74,9 +73,7 @@ Module modStrings
         End If
 
         'Extracted string
-        newString = Mid(actString, staPos, i)
-
-        Return newString
+        Return Mid(actString, staPos, i)
 
     End Function
 
@@ -102,20 +99,20 @@ Module modStrings
     Function sbCalendarAdd(ByVal ActiveDate As String, ByVal Days As Integer, _
                             ByVal Months As Integer, ByVal Years As Integer)
 
-        ' Fields are read by position: for "05.03.2020", activeDay gets 2020, dMonths 3 and dYears
+        ' Fields are read by position: for "05.03.2020", dateYear gets 2020, dateMonth 3 and dateDay
         ' 5. The Boolean overloads of sbExtract are the ones called here.
-        Dim activeDay As Integer = CInt(Val(sbExtract(ActiveDate, ".", 2, False)))
-        Dim leave As String = CType(sbExtract(ActiveDate, ".", 2, True), String)
-        Dim dMonths As Integer, dYears As Integer
+        Dim dateYear As Integer = CInt(Val(sbExtract(ActiveDate, ".", 2, False)))
+        Dim dayAndMonth As String = CType(sbExtract(ActiveDate, ".", 2, True), String)
+        Dim dateMonth As Integer, dateDay As Integer
 
         ' A zero or non-numeric third or second field returns ActiveDate unchanged, since Val
         ' gives 0.
-        If activeDay > 0 Then
+        If dateYear > 0 Then
 
-            dMonths = CInt(Val(sbExtract(leave, ".", 1, False)))
+            dateMonth = CInt(Val(sbExtract(dayAndMonth, ".", 1, False)))
 
-            If dMonths > 0 Then
-                dYears = CInt(Val(sbExtract(leave, ".", True)))
+            If dateMonth > 0 Then
+                dateDay = CInt(Val(sbExtract(dayAndMonth, ".", True)))
             Else
                 Return (ActiveDate)
             End If
@@ -128,8 +125,8 @@ Module modStrings
 
         ' There is no carry between fields and leading zeros drop: "05.03.2020" with Days 1,
         ' Months 2, Years 1 gives "6.5.2021".
-        Return ((dYears + Days).ToString + "." + (dMonths + Months).ToString + _
-                "." + (activeDay + Years).ToString)
+        Return ((dateDay + Days).ToString + "." + (dateMonth + Months).ToString + _
+                "." + (dateYear + Years).ToString)
 
     End Function
 
