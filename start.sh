@@ -4,7 +4,7 @@
 cd "$(dirname "$0")"
 here=$(pwd)
 export MONO_IOMAP=all PATH="$here/stubs/cmd:$PATH"
-exe="$here/002_EVNETIX/src/bin/Release/net48/EVNETIX.exe"
+exe="$here/EVNETIX/src/bin/Release/net48/EVNETIX.exe"
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a -s "-screen 0 1280x1024x24" mono "$exe" "$@"
 fi
