@@ -367,7 +367,7 @@ ExitLoop:
 
         ' This local hides the shared iEntity; here the index comes straight from the combo box.
         Dim iEntity As Integer
-        Dim fpSections As strHullFile
+        Dim HullFile As strHullFile
 
         dgvTable.EndEdit()
         If iHull < 0 Then Exit Sub
@@ -376,11 +376,11 @@ ExitLoop:
 
         If iEntity < 0 Then Exit Sub
 
-        fpSections = Project.HullFiles(iHull)
+        HullFile = Project.HullFiles(iHull)
 
-        If fpSections.Sections Is Nothing Then Exit Sub
+        If HullFile.Sections Is Nothing Then Exit Sub
         ' An index past the end leaves the list untouched, but the combo box is still refilled.
-        If iEntity <= fpSections.Sections.Count - 1 Then
+        If iEntity <= HullFile.Sections.Count - 1 Then
             Project.HullFiles(iHull).Sections.RemoveAt(iEntity)
         End If
 

@@ -448,8 +448,8 @@ Partial Public Class MDIParent
 #Region "MESH, New input Data"
     Private Sub miMesInpDataNew_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Application.DoEvents()
-        Dim frmSMO As New ShipPojectForm
-        frmSMO.Show()
+        Dim inputForm As New ShipPojectForm
+        inputForm.Show()
     End Sub
 
 #End Region

@@ -25,9 +25,9 @@ Imports EVNETIX.modStrings
             k = k + 1
             HF.Name = "HullData-" & k.ToString
             SeekName = False
-            Dim hydSte As New strHullFile
-            For Each hydSte In Project.HullFiles
-                If hydSte.Name = HF.Name Then SeekName = True
+            Dim existingHullFile As New strHullFile
+            For Each existingHullFile In Project.HullFiles
+                If existingHullFile.Name = HF.Name Then SeekName = True
             Next
 
         Loop Until SeekName = False
@@ -123,17 +123,17 @@ err_AddHullFileToProject:
         End If
         Dim section_i As Integer
         Dim SecPt_i As Integer
-        Dim hydSte As strSection
+        Dim hullSection As strSection
         Dim SecPt As strPoint
         ' Sections inserted or removed in the table count too, so NSECT from the read is not used.
         For section_i = 0 To hDta.Sections.Count - 1
-            hydSte = hDta.Sections.Item(section_i)
+            hullSection = hDta.Sections.Item(section_i)
             ' X comes from the first point, so every section needs at least one point.
-            SecPt = hydSte.SecPts.Item(0)
-            Str = Format(SecPt.X, F5) & vbTab & Format(hydSte.SecPts.Count, IF0)
+            SecPt = hullSection.SecPts.Item(0)
+            Str = Format(SecPt.X, F5) & vbTab & Format(hullSection.SecPts.Count, IF0)
             PrintLine(1, Str)
-            For SecPt_i = 0 To hydSte.SecPts.Count - 1
-                SecPt = hydSte.SecPts.Item(SecPt_i)
+            For SecPt_i = 0 To hullSection.SecPts.Count - 1
+                SecPt = hullSection.SecPts.Item(SecPt_i)
                 Str = Format(SecPt.Y, F5) & vbTab & Format(SecPt.Z, F5) & vbTab & Format(SecPt.IDKN, IF1)
                 PrintLine(1, Str)
             Next

@@ -27,7 +27,7 @@ Friend Module modDrawings
         On Error GoTo Error_Handler
 
         Dim innerElm As clsEntities
-        Dim innerGroups As Integer
+        Dim elementIndex As Integer
 
         '-------------------------
         '   Kontrollen
@@ -43,11 +43,11 @@ Friend Module modDrawings
         innerElm = modProject.Project.Groups.GetElementsByGroupIDs(modProject.Project.Views.Item(iView).elmGroups)
 
         ' Each entry is an index into Project.Elements.
-        For Each innerGroups In innerElm
+        For Each elementIndex In innerElm
 
             '-----------------
             '   Zeichne Panels
-            DrawQuad(modProject.Project.Elements.Item(innerGroups))
+            DrawQuad(modProject.Project.Elements.Item(elementIndex))
 
         Next
 
