@@ -101,10 +101,10 @@ namespace openglFramework
         {
             // The stencil path runs only when transparency is requested and the context has
             // stencil bits. Otherwise the shadow is drawn opaque in the grey set below.
-            bool b = (shadowMode == shadowType.Transparent && stencilBits > 0);
+            bool useStencil = (shadowMode == shadowType.Transparent && stencilBits > 0);
 
             OpenGL.gl.Color3ub(63, 63, 63);
-            if(b)
+            if(useStencil)
             {
                 // Use stencil trick to avoid multiple blending of the shadow
                 OpenGL.gl.Enable(GL_STENCIL_TEST);
@@ -144,7 +144,7 @@ namespace openglFramework
 
             OpenGL.gl.PopMatrix();
 
-            if(b)
+            if(useStencil)
             {
                 // Accept the new color again
                 OpenGL.gl.ColorMask(true, true, true, true);

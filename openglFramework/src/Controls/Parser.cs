@@ -33,8 +33,8 @@ namespace openglFramework.Controls
             line = 0;
             state = 1;
             int j;
-            int b = 0;
-            int c = 0;
+            int braces = 0;
+            int operands = 0;
             // state below zero means ShowError has run. The loop stops without advancing line, so
             // line still names the failing line.
             while ((line < source.Length) && (state >= 0))
@@ -101,10 +101,10 @@ namespace openglFramework.Controls
                                     ((Element)code.elements[(code.current + 1)]).a1.element = ((Element)code.elements[code.current]);
                                     ((Element)code.elements[(code.current + 1)]).a2.element = ((Element)code.elements[(code.current + 2)]);
                                     ((Element)code.elements[(code.current + 2)]).a1.element = ((Element)code.elements[code.current]);
-                                    // b counts open minus close braces and c counts operands, both
+                                    // braces counts open minus close braces and operands counts the operands, both
                                     // for this condition only.
-                                    b = 0;
-                                    c = 0;
+                                    braces = 0;
+                                    operands = 0;
                                     statement.c += 5;
                                     state = 100;
                                 }
@@ -120,8 +120,8 @@ namespace openglFramework.Controls
                                     ((Element)code.elements[(code.current + 1)]).a1.element = ((Element)code.elements[code.current]);
                                     ((Element)code.elements[(code.current + 1)]).a2.element = ((Element)code.elements[(code.current + 2)]);
                                     ((Element)code.elements[(code.current + 2)]).a1.element = null;
-                                    b = 0;
-                                    c = 0;
+                                    braces = 0;
+                                    operands = 0;
                                     statement.c += 2;
                                     state = 100;
                                 }
@@ -208,8 +208,8 @@ namespace openglFramework.Controls
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("member", null));
                                     ((Element)code.elements[code.current]).a1.index = statement.integer;
-                                    b = 0;
-                                    c = 1;
+                                    braces = 0;
+                                    operands = 1;
                                     statement.c += statement.extracted.Length;
                                     state = 40;
                                 }
@@ -296,7 +296,7 @@ namespace openglFramework.Controls
                                 }
                                 else ShowError("= operator expected");
                                 break;
-                            // Expects an operand or '('. Each operand adds one to c. A '(' stays
+                            // Expects an operand or '('. Each operand adds one to operands. A '(' stays
                             // in state 100 so that nested braces can follow.
                             case 100: // expression reading
                                 if (statement.c == statement.chars.Length) ShowError("Unexpected end of line");
@@ -304,7 +304,7 @@ namespace openglFramework.Controls
                                 {
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("brace", null));
-                                    b += 1;
+                                    braces += 1;
                                     statement.c += 1;
                                     state = 100;
                                 }
@@ -313,7 +313,7 @@ namespace openglFramework.Controls
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("token", null));
                                     ((Element)code.elements[code.current]).index = 0;
-                                    c += 1;
+                                    operands += 1;
                                     statement.c += 5;
                                     state = 102;
                                 }
@@ -322,7 +322,7 @@ namespace openglFramework.Controls
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("string", null));
                                     ((Element)code.elements[code.current]).string_literal = statement.extracted;
-                                    c += 1;
+                                    operands += 1;
                                     statement.c += (statement.extracted.Length + 2);
                                     state = 101;
                                 }
@@ -331,7 +331,7 @@ namespace openglFramework.Controls
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("number", null));
                                     ((Element)code.elements[code.current]).number_literal = statement.number;
-                                    c += 1;
+                                    operands += 1;
                                     statement.c += statement.extracted.Length;
                                     state = 101;
                                 }
@@ -340,7 +340,7 @@ namespace openglFramework.Controls
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("member", null));
                                     ((Element)code.elements[code.current]).a1.index = statement.integer;
-                                    c += 1;
+                                    operands += 1;
                                     statement.c += statement.extracted.Length;
                                     state = 104;
                                 }
@@ -354,11 +354,11 @@ namespace openglFramework.Controls
                                     // At least two operands are required, so a lone condition such
                                     // as "if token" with a single operand is
                                     // rejected. For an assignment, the target member counts as one
-                                    // of the two operands. For example, "a.b = 3" gives c = 2
-                                    // here, because c starts at 1 for the target.
-                                    if (c >= 2)
+                                    // of the two operands. For example, "a.b = 3" gives operands = 2
+                                    // here, because operands starts at 1 for the target.
+                                    if (operands >= 2)
                                     {
-                                        if (b == 0)
+                                        if (braces == 0)
                                         {
                                             state = 0;
                                             // Steps onto the pending end condition or end
@@ -368,7 +368,7 @@ namespace openglFramework.Controls
                                             code.current += 1;
                                             code.current = SolvePrecedence();
                                         }
-                                        else if (b < 0) ShowError("Too many close braces - ')'");
+                                        else if (braces < 0) ShowError("Too many close braces - ')'");
                                         else ShowError("Too many open braces - '('");
                                     }
                                     else ShowError("This expression requires at least two operands");
@@ -377,7 +377,7 @@ namespace openglFramework.Controls
                                 {
                                     code.current += 1;
                                     code.elements.Insert(code.current, new Element("brace", null));
-                                    b -= 1;
+                                    braces -= 1;
                                     statement.c += 1;
                                     state = 101;
                                 }
