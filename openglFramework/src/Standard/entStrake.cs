@@ -697,22 +697,6 @@ namespace openglFramework.Standard
 			{
 			}
 		}
-		
-		/// <summary>
-		/// Draws the entity, but from the perspective of selection by color. Thus, tricolor entities must be drawn with
-		/// patches of 3 different colors.The specified indexMappedColor is the color with which it will be drawn.
-		/// </summary>
-		/// <param name="indexMappedColor">A Color that represents the color with which it will be drawn.</param>
-		public override void DrawForSelection(Color indexMappedColor)
-		{
-			gl.Color3ub(indexMappedColor.R, indexMappedColor.G, indexMappedColor.B);
-			gl.Begin(curved ? gl.QUAD_STRIP : gl.QUADS);
-			// All stored vertices are drawn with the same layout as Draw, so selection picks the
-			// whole panel.
-			for(int i=0;i<points;i++)
-				gl.Vertex3f(vertices[i,0], vertices[i,1], vertices[i,2]);
-			gl.End();
-		}
 
 		/// <summary>
 		/// Creates a new quad with the same vertices, normal, color of edges and color of faces.
