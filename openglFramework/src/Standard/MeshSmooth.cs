@@ -437,8 +437,6 @@ namespace openglFramework.Standard
 		
 		protected virtual void BuildDrawDisplayList()
 		{
-			if (drawList == 0)
-				drawList = OpenGL.gl.GenLists(1);
 			OpenGL.gl.NewList(drawList, GL_COMPILE);
 			if (numTriangles > 0)
 			{
