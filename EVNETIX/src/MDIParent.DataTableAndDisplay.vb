@@ -247,7 +247,8 @@ Partial Public Class MDIParent
         If idgvTable = "Hull" Then
             ' The grid's first column is skipped, so grid column 1 maps to hull line index 0.
             ChangeHullLine(e.ColumnIndex - 1, e.RowIndex, CDbl(e.Value))
-            Call cmbEntities_SelectedIndexChanged(Nothing, Nothing)
+            ' The grid is rebuilt once the edit has ended: Return still moves the current cell on.
+            BeginInvoke(New EventHandler(AddressOf cmbEntities_SelectedIndexChanged), Nothing, EventArgs.Empty)
 
             'Check and write to SMI file
         ElseIf idgvTable = "Mesh" Then

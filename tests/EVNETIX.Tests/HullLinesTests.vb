@@ -85,8 +85,18 @@ Public Class HullLinesTests
         Assert.True(main.dgvTable.BeginEdit(True))
         main.dgvTable.EditingControl.Text = "6"
         Assert.True(main.dgvTable.EndEdit())
+        Program.Pump()
         Assert.Equal(6.0, Section(2)(1).Y)
         Assert.Equal("6.00", main.dgvTable.Rows(1).Cells(2).Value)
+
+        ' Return on a row with a row below ends the edit the same way.
+        main.dgvTable.CurrentCell = main.dgvTable.Rows(0).Cells(2)
+        Assert.True(main.dgvTable.BeginEdit(True))
+        main.dgvTable.EditingControl.Text = "4.4"
+        Invoke(main.dgvTable, "ProcessDialogKey", Keys.Return)
+        Program.Pump()
+        Assert.Equal(4.4, Section(2)(0).Y, 5)
+        Assert.Equal("4.40", main.dgvTable.Rows(0).Cells(2).Value)
     End Sub
 
     <Fact>
