@@ -92,6 +92,9 @@ Partial Public Class MDIParent
         'Handels
         'timFocus.Tick
 
+        ' Mono paints a view window active without always raising its Enter or Activated, so the
+        ' view painted active is made the active view here.
+        If TypeOf ActiveMdiChild Is MainForm AndAlso ActiveMdiChild IsNot actOpenGL Then CType(ActiveMdiChild, MainForm).MainForm_Enter(Nothing, Nothing)
         If Not actOpenGL Is Nothing Then
             tslMDI.Text = "Active view is: " & actOpenGL.Text
         Else

@@ -36,7 +36,7 @@ Public Class MainForm
         openGLControl1.DrawScene(1.0F, True)
     End Sub
 
-    Private Sub MainForm_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter, MyBase.Activated
+    Friend Sub MainForm_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter, MyBase.Activated
         ' Records this window as the active one; iView is then the position in Project.Views of
         ' the view whose ID is IDView.
         actOpenGL = Me
@@ -58,7 +58,8 @@ Public Class MainForm
         Me.SaveSettings(False)
         Application.DoEvents()
         OpenGLForms.Remove(Me)
-        ' Mono makes no other view active when a view closes, so the last one opened is.
+        ' Mono may raise no Activated on the view it paints active when a view closes, so the last
+        ' one opened stands in until MDIParent.timFocus_Tick finds the one painted active.
         If actOpenGL Is Me And OpenGLForms.Count > 0 Then CType(OpenGLForms(OpenGLForms.Count - 1), MainForm).MainForm_Enter(Nothing, Nothing)
 
         ' Renew Explorer Tree ...

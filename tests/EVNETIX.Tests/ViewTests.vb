@@ -52,11 +52,26 @@ Public Class ViewTests
         Assert.Null(FormOf(a))
         Assert.Same(b, modProject.Project.Views(modDrawings.iView))
 
-        ' Deleting the active view makes the view opened last the active one.
+        ' Deleting the active view makes the view painted active the active one.
         Invoke(main, "miVieDelete_Click", Nothing, EventArgs.Empty)
+        Invoke(main, "timFocus_Tick", Nothing, EventArgs.Empty)
         Assert.Null(FormOf(b))
-        Assert.Same(modDrawings.OpenGLForms(modDrawings.OpenGLForms.Count - 1), modDrawings.actOpenGL)
+        Assert.Same(main.ActiveMdiChild, modDrawings.actOpenGL)
         Assert.Same(modProject.Project.Views.Value(modDrawings.actOpenGL.IDView), modProject.Project.Views(modDrawings.iView))
+    End Sub
+
+    <Fact>
+    Public Sub ViewPaintedActiveIsTheActiveViewThoughNoEventSaysSo()
+        Dim main As MDIParent = Program.Main()
+        Dim a As MainForm = FormOf(modProject.Project.Views(NewView(main)))
+        NewView(main)
+        ' Mono brings a clicked view window to the front without always raising Enter or Activated.
+        a.BringToFront()
+        Assert.Same(a, main.ActiveMdiChild)
+        Invoke(main, "timFocus_Tick", Nothing, EventArgs.Empty)
+        Assert.Same(a, modDrawings.actOpenGL)
+        Assert.Same(modProject.Project.Views.Value(a.IDView), modProject.Project.Views(modDrawings.iView))
+        Assert.Equal("Active view is: " & a.Text, main.tslMDI.Text)
     End Sub
 
     <Fact>
