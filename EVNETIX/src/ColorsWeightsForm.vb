@@ -36,6 +36,7 @@ Public Class ColorsWeightsForm
     Private Sub butBacModDefaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butBacModDefaults.Click
         butBacGraColTop.BackColor = Color.Black
         butBacGraColBottom.BackColor = Color.White
+        If rbBacModNone.Checked Then rbBacModNone_CheckedChanged(rbBacModNone, System.EventArgs.Empty)
         rbBacModNone.Checked = True
     End Sub
 
