@@ -61,6 +61,7 @@ Public Class RunSolForm
         prj = Nothing
         Exit Sub
 ExitPR:
+        AppIsBusy(Cursors.Default)
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, "butRunSolver")
         Exit Sub
     End Sub
