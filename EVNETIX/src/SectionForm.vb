@@ -21,7 +21,9 @@ Public Class SectionForm
 
     Public Sub ShowPicture(ByVal FileName As String)
 
+        Dim oldImage As System.Drawing.Image = pcbPreview.Image
         pcbPreview.Image = System.Drawing.Image.FromFile(FileName)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
@@ -152,7 +154,7 @@ Public Class SectionForm
     Private Sub butLoadPicture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butLoadPicture.Click
         Dim sFiles As String
         sFiles = CStr(BrowsePictureFile())
-        If sFiles <> "" Then pcbPreview.Image = System.Drawing.Image.FromFile(sFiles)
+        If sFiles <> "" Then ShowPicture(sFiles)
     End Sub
 
 
