@@ -78,12 +78,16 @@ Public Class ShipPojectForm
         Me.txtMNLDirect.Text = Format(tmpSMInput.NLONG, "#0")
         Me.txtMNASection.Text = Format(tmpSMInput.NTOCZ, "#0")
 
-        ' A flag of 0 does not reset the combo; only 1 changes the selection, so a selection left
-        ' from an earlier fill can remain.
+        ' A flag of 0 selects index 0 and a flag of 1 selects index 1; any other value leaves the
+        ' combo as it was.
         If tmpSMInput.IRR = 1 Then Me.cmbMIFSurface.SelectedIndex = 1
+        If tmpSMInput.IRR = 0 Then Me.cmbMIFSurface.SelectedIndex = 0
         If tmpSMInput.IKN = 1 Then Me.cmbMKnuckle.SelectedIndex = 1
+        If tmpSMInput.IKN = 0 Then Me.cmbMKnuckle.SelectedIndex = 0
         If tmpSMInput.IAB = 1 Then Me.cmbMAAWLine.SelectedIndex = 1
+        If tmpSMInput.IAB = 0 Then Me.cmbMAAWLine.SelectedIndex = 0
         If tmpSMInput.IFL = 1 Then Me.cmbMFDPanels.SelectedIndex = 1
+        If tmpSMInput.IFL = 0 Then Me.cmbMFDPanels.SelectedIndex = 0
         ' The knuckle boxes hold the stored point whatever IKN is, so a Save keeps it.
         Me.txtMLP1KPt.Text = Format(tmpSMInput.XKN1, "#0.0#")
         Me.txtMVP1KPt.Text = Format(tmpSMInput.ZKN1, "#0.0#")
@@ -363,6 +367,7 @@ Public Class ShipPojectForm
         If tmpSMInput.T < 0 Then
             MsgBox("Draught can not be less than 0.0.", MsgBoxStyle.Critical, "EVNETIX Input Error")
             Me.txtDraught.Text = Format(0, "#0.0#")
+            tmpSMInput.T = 0
         End If
 
         tmpSMInput.HANG = Val(Me.txtHeel.Text)
@@ -374,16 +379,18 @@ Public Class ShipPojectForm
         End If
 
         ' With knuckle points on, the stored XKN1 and ZKN1 are written into the boxes before they
-        ' are read back below.
+        ' are read back below, unless the event comes from one of those boxes.
         If Me.cmbMKnuckle.SelectedIndex = 0 Then 'Knuckle points are not to be takento account
             Me.txtMLP1KPt.Visible = False
             Me.txtMVP1KPt.Visible = False
             tmpSMInput.IKN = 0
         ElseIf Me.cmbMKnuckle.SelectedIndex = 1 Then 'Knuckle points are to be taken into account
             Me.txtMLP1KPt.Visible = True
-            Me.txtMLP1KPt.Text = Format(tmpSMInput.XKN1, "#0.0#")
             Me.txtMVP1KPt.Visible = True
-            Me.txtMVP1KPt.Text = Format(tmpSMInput.ZKN1, "#0.0#")
+            If sender IsNot Me.txtMLP1KPt AndAlso sender IsNot Me.txtMVP1KPt Then
+                Me.txtMLP1KPt.Text = Format(tmpSMInput.XKN1, "#0.0#")
+                Me.txtMVP1KPt.Text = Format(tmpSMInput.ZKN1, "#0.0#")
+            End If
             tmpSMInput.IKN = 1
         End If
         ' Read even while the boxes are hidden, so the last values stay in the record when knuckle

@@ -131,15 +131,31 @@ Public Class InputDeckTests
         File.WriteAllText(deck, File.ReadAllText(first).Replace("KNUCK" & vbCrLf & "1", "KNUCK" & vbCrLf & "0") _
             .Replace("12.250 2.125", "10.500 1.250"))
         Invoke(main, "ImportInputData", deck)
+        main.miMeshInpDatShoInpForm.PerformClick()           ' the form first shows a deck with knuckles
         modProject.iSMI = modProject.Project.SMInputFiles.Count - 1
         main.miMeshInpDatShoInpForm.PerformClick()
         Dim form As ShipPojectForm = modProject.actShiProForm
+        Assert.Equal(0, form.cmbMKnuckle.SelectedIndex)
 
         form.txtDraught.Text = "7.5"
         Answered(Sub() form.butSaveInpData.PerformClick())
         form.Close()
         Assert.Equal(0, modProject.Project.SMInputFiles(modProject.iSMI).IKN)
         Assert.Contains("10.500 1.250", File.ReadAllText(deck))
+    End Sub
+
+    <Fact>
+    Public Sub InputFormStoresATypedKnucklePointAndNoNegativeDraught()
+        Dim main As MDIParent = Program.Main()
+        modProject.iSMI = ImportDeck(main)
+        main.miMeshInpDatShoInpForm.PerformClick()
+        Dim form As ShipPojectForm = modProject.actShiProForm
+        form.txtMLP1KPt.Text = "14.5"
+        Answered(Sub() form.txtDraught.Text = "-2")
+        form.Close()
+        Dim deck As strSMInput = modProject.Project.SMInputFiles(modProject.iSMI)
+        Assert.Equal(14.5F, deck.XKN1)
+        Assert.Equal(0F, deck.T)
     End Sub
 
     <Fact>
