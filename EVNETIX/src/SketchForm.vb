@@ -78,7 +78,9 @@ Public Class SketchForm
         sNewPicFile = BrowsePictureFile()
 
         If sNewPicFile <> "" Then
+            Dim oldImage As System.Drawing.Image = pcbPreview.Image
             pcbPreview.Image = System.Drawing.Image.FromFile(sNewPicFile)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
 
     End Sub
