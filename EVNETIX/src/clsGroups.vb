@@ -42,7 +42,13 @@ Imports System.Collections
             Return Nothing
         End Get
         Set(ByVal Value As clsGroup)
-            List.Insert(ID, Value)
+            For i As Integer = 0 To List.Count - 1
+                If CType(List(i), clsGroup).ID = ID Then
+                    List(i) = Value
+                    Exit Property
+                End If
+            Next
+            List.Add(Value)
         End Set
     End Property
 
@@ -80,9 +86,11 @@ Imports System.Collections
 
         For Each vi As clsView In Project.Views
             Dim x As Integer = -1
+            Dim rm As New ArrayList
             If vi.elmGroups IsNot Nothing Then
                 For Each a As Integer In vi.elmGroups
                     x += 1
+                    b = False
                     For Each gr As clsGroup In Project.Groups
                         If gr.ID = a Then
                             b = True
@@ -90,8 +98,11 @@ Imports System.Collections
                         End If
                     Next
                     If b = False Then
-                        vi.elmGroups.RemoveAt(x)
+                        rm.Add(x)
                     End If
+                Next
+                For i As Integer = rm.Count - 1 To 0 Step -1
+                    vi.elmGroups.RemoveAt(CInt(rm(i)))
                 Next
             End If
         Next
