@@ -29,8 +29,8 @@ Imports EVNETIX.modDrawings
             ' matches.
             Dim pos As Integer = -1
             Dim bfound As Boolean = False
-            For Each v As clsView In Me
-                pos = pos + 1
+            For pos = 0 To List.Count - 1
+                Dim v As clsView = CType(List.Item(pos), clsView)
                 If v.ID = ID Then
                     List.Item(pos) = value
                     bfound = True
