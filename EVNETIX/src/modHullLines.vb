@@ -28,7 +28,7 @@ Module modHullLines
                 .Columns.Add("clmZCoord", "Z")
 
                 .Columns.Item(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-                For i = 0 To .Columns.Count
+                For i = 0 To .Columns.Count - 1
                     .Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
                 Next
 
@@ -61,9 +61,9 @@ Module modHullLines
         Exit Sub
 
 L0:
-        Resume Next
         Table.Rows.Clear()
         Table.Columns.Clear()
+        AppIsBusy(Cursors.Default)
     End Sub
 
     ''' <summary>
@@ -89,6 +89,10 @@ L0:
 
                     iP = -1
                     For Each vRow In Table.Rows
+                        vSPoint = New strPoint
+                        vSPoint.X = CDbl(DirectCast(vRow, DataGridViewRow).Cells(1).Value)
+                        vSPoint.Y = CDbl(DirectCast(vRow, DataGridViewRow).Cells(2).Value)
+                        vSPoint.Z = CDbl(DirectCast(vRow, DataGridViewRow).Cells(3).Value)
                         secPts.Add(vSPoint)
                     Next
 
