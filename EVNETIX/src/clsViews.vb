@@ -27,9 +27,8 @@ Imports EVNETIX.modDrawings
         Set(ByVal value As clsView)
             ' The setter replaces every entry with that ID and appends the value when none
             ' matches.
-            Dim pos As Integer = -1
             Dim bfound As Boolean = False
-            For pos = 0 To List.Count - 1
+            For pos As Integer = 0 To List.Count - 1
                 Dim v As clsView = CType(List.Item(pos), clsView)
                 If v.ID = ID Then
                     List.Item(pos) = value

@@ -84,7 +84,7 @@ L0:
 
                 With Project.HullFiles.Item(iHull)
 
-                    Dim vSPoint As New strPoint
+                    Dim vSPoint As strPoint
                     Dim vRow As Object
 
                     iP = -1
