@@ -126,12 +126,13 @@ Public Class InputDeckTests
     <Fact>
     Public Sub InputFormSaveKeepsTheKnucklePointOfADeckWithoutKnuckles()
         Dim main As MDIParent = Program.Main()
-        Dim first As String = modProject.Project.SMInputFiles(ImportDeck(main)).Name
+        modProject.iSMI = ImportDeck(main)
+        Dim first As String = modProject.Project.SMInputFiles(modProject.iSMI).Name
         Dim deck As String = Path.ChangeExtension(first, ".flat.mol")
         File.WriteAllText(deck, File.ReadAllText(first).Replace("KNUCK" & vbCrLf & "1", "KNUCK" & vbCrLf & "0") _
             .Replace("12.250 2.125", "10.500 1.250"))
         Invoke(main, "ImportInputData", deck)
-        main.miMeshInpDatShoInpForm.PerformClick()           ' the form first shows a deck with knuckles
+        main.miMeshInpDatShoInpForm.PerformClick()           ' the form first shows the deck with knuckles
         modProject.iSMI = modProject.Project.SMInputFiles.Count - 1
         main.miMeshInpDatShoInpForm.PerformClick()
         Dim form As ShipPojectForm = modProject.actShiProForm
