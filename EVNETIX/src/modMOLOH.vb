@@ -19,8 +19,9 @@ Module modMOLOH
 
     'loading of the rhino data file
     Public Sub LoadMeshData(ByVal FileName As String)
-        ' Any error shows a message and then resumes at the statement after the one that failed,
-        ' so a bad line is skipped and loading carries on.
+        ' Any error shows a message. A file that cannot be opened ends the load; any other error
+        ' resumes at the statement after the one that failed, so a bad line is skipped and loading
+        ' carries on.
         On Error GoTo L2
 
         Dim ArrayItem() As String = New String(100) {}
@@ -29,6 +30,9 @@ Module modMOLOH
         Dim LoadState As String = ""
         Dim panelPropertyIndex As Integer = -1
         Dim pointPropertyIndex As Integer = -1
+
+        'open file for input, before anything is discarded
+        FileOpen(1, FileName, OpenMode.Input)
 
         ' Loading replaces every collection, so earlier points, elements, properties and groups
         ' are discarded.
@@ -40,9 +44,6 @@ Module modMOLOH
             v.PropID = -1 : v.PoiPropID = -1
         Next
         Project.Groups = New clsGroups
-
-        'open file for input
-        FileOpen(1, FileName, OpenMode.Input)
 
         Do Until EOF(1)
 
@@ -203,6 +204,8 @@ L1:
         Exit Sub
 L2:
         MsgBox(Err.Description & ". LoadMeshData", MsgBoxStyle.Exclamation)
+        ' File number 1 is free only when the open failed: there is nothing to read then.
+        If FreeFile() = 1 Then Exit Sub
         ' Execution continues after the failing statement. Errors inside the loop do not end the
         ' load.
         Resume Next

@@ -43,6 +43,15 @@ Public Class MeshTests
     End Sub
 
     <Fact>
+    Public Sub MeshFileThatCannotBeOpenedKeepsTheLoadedMesh()
+        Dim main As MDIParent = Program.Main()
+        main.ReloadOutputData(WriteMesh("1 1 2 3 4 1"))
+        Dim points As clsPoint = modProject.Project.Points
+        Answered(Sub() modMOLOH.LoadMeshData(Path.Combine(Path.GetTempPath(), "evnetix-missing.msh")))
+        Assert.Same(points, modProject.Project.Points)
+    End Sub
+
+    <Fact>
     Public Sub SolverReloadsTheMeshOfTheCheckedDeck()
         Dim main As MDIParent = Program.Main()
         modMOLOH.LoadSMInputFile(WriteDeck())
