@@ -70,7 +70,7 @@ Partial Public Class MDIParent
                                 strData(iElement) = xmlSelNode.InnerText
                             Next
                             dgvTable.Rows.Add(strLineValues)                            ' Add a row
-                            If Not strData(0) Is Nothing Then
+                            If Not strData Is Nothing Then
                                 Dim cbcCol As New DataGridViewComboBoxCell
                                 cbcCol.DataSource = strData
                                 cbcCol.AutoComplete = True                              ' Editing control will auto-complete
@@ -101,8 +101,8 @@ Partial Public Class MDIParent
                 dgvTable.Columns(iNodes).SortMode = DataGridViewColumnSortMode.NotSortable
             Next
             ' This sets the tooltip on the last row added, which is the previous element's row
-            ' when this element added none.
-            dgvTable.Rows(dgvTable.Rows.Count - 1).Cells(0).ToolTipText = xmlNode.Attributes.Item(1).InnerText      ' Last description
+            ' when this element added none. An element without a description sets none.
+            If Not xmlNode.Attributes.Item(1) Is Nothing Then dgvTable.Rows(dgvTable.Rows.Count - 1).Cells(0).ToolTipText = xmlNode.Attributes.Item(1).InnerText ' Last description
         Next
 
         ' Finalize
@@ -382,8 +382,7 @@ ErrHand:
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, _
                             ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
 
-        ' Errors in the launch and read steps are skipped rather than raised.
-        On Error Resume Next
+        ' Errors in the launch and read steps are raised, so RunWorkerCompleted reports them.
         Dim writer As StreamWriter
         Dim reader As StreamReader
         Dim p1 As New Process
@@ -413,7 +412,8 @@ ErrHand:
 
         ' ReadToEnd returns only once cmd closes its output, which happens after the "exit" line
         ' above has been run; without that line this call would block the worker forever.
-        txtCommand.Text = reader.ReadToEnd
+        ' The output is shown by RunWorkerCompleted, on the thread that owns txtCommand.
+        e.Result = reader.ReadToEnd
 
         writer.Close()
         reader.Close()
@@ -421,7 +421,7 @@ ErrHand:
 
     Private Sub backgroundWorker1_RunWorkerCompleted(ByVal sender As Object, _
                             ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        If e.Error IsNot Nothing Then MsgBox("Error running MMG.EXE. backgroundWorker1", MsgBoxStyle.Critical)
+        If e.Error IsNot Nothing Then MsgBox("Error running MMG.EXE. backgroundWorker1", MsgBoxStyle.Critical) Else txtCommand.Text = e.Result
     End Sub
 
     Private Sub miMeshSolRun_Click(ByVal sender As System.Object, _

@@ -160,6 +160,16 @@ Public Class InputDeckTests
     End Sub
 
     <Fact>
+    Public Sub TemplateRowsWithoutSelectionsOrDescriptionStillFillTheGrid()
+        Dim main As MDIParent = Program.Main()
+        Dim template As New Xml.XmlDocument
+        template.LoadXml("<Template><R1 id=""name"" desc=""File name"" data=""str/ / / "" /><R2 id=""note"" />" &
+                         "<R3 id=""kind"" desc=""Kind"" data=""sel/ / / "" /></Template>")
+        main.FillShiAndMeshTemplate(template)
+        Assert.Equal(New String() {"File name", "Kind"}, main.dgvTable.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub CreateMeshWithoutADeckLeavesNoBusyCursor()
         Dim main As MDIParent = Program.Main()
         modProject.iSMI = If(modProject.Project.SMInputFiles Is Nothing, 0, modProject.Project.SMInputFiles.Count)

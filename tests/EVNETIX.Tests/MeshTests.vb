@@ -29,7 +29,13 @@ Public Class MeshTests
         modProject.iSMI = modProject.Project.SMInputFiles.Count - 1
         modProject.SolverPath = Path.GetDirectoryName(GetType(MDIParent).Assembly.Location)
 
-        Invoke(main, "ctmSMICreMesh_Click", Nothing, EventArgs.Empty)
+        ' The generator's output reaches the command window from the thread that owns it.
+        Control.CheckForIllegalCrossThreadCalls = True
+        Try
+            Invoke(main, "ctmSMICreMesh_Click", Nothing, EventArgs.Empty)
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
 
         Assert.Equal(deck, File.ReadAllLines(deck)(0))
         Assert.Contains("24 panels", main.txtCommand.Text)
@@ -40,6 +46,20 @@ Public Class MeshTests
         Assert.Equal(msh, modProject.Project.SMOutputFiles(modProject.iSMO).Name)
         Assert.Equal(New Object() {1, 2, 3}, modProject.Project.Views(modDrawings.iView).elmGroups.Cast(Of Object)().ToArray())
         Assert.Equal(48, modDrawings.actOpenGL.openGLControl1.model.panels.entities.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CreateMeshWithoutAShellToRunItSaysSo()
+        Dim main As MDIParent = Program.Main()
+        modMOLOH.LoadSMInputFile(WriteDeck())
+        modProject.iSMI = modProject.Project.SMInputFiles.Count - 1
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", "")
+        Try
+            Assert.NotNull(Answered(Sub() Invoke(main, "ctmSMICreMesh_Click", Nothing, EventArgs.Empty)))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
     End Sub
 
     <Fact>

@@ -14,6 +14,9 @@ Public Module Program
     Public StartWindows As New List(Of String)
 
     Public Function Main() As MDIParent
+        ' Work handed back to the window thread (a background worker's completion) goes through
+        ' the window's message loop, as in the running program; xunit sets its own context per test.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If _main Is Nothing Then
             Dim app = Global.EVNETIX.My.MyProject.Application
             ' The test runner's own arguments are not the program's: start it with none.
