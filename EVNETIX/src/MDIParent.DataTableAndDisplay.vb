@@ -440,8 +440,8 @@ ExitLoop:
 
         'handles miViewSavePictures.Click
 
-        'Captures all pictures
-        On Error Resume Next
+        'Captures all pictures; a capture or save that fails is reported and ends the job
+        On Error GoTo SaveErr
 
         'Needed for updating view
         Application.DoEvents()
@@ -473,6 +473,9 @@ ExitLoop:
 
         ' CurDir is shown because the pictures were saved with relative paths.
         MsgBox("Pictures are saved in: " & CurDir() & " directory.")
+        Exit Sub
+SaveErr:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Save pictures")
 
     End Sub
 
@@ -482,7 +485,7 @@ ExitLoop:
     ''' </summary>
     Private Sub miViewSavePicturesPoiProperty_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miViewSavePicturesPoiProperty.Click
 
-        On Error Resume Next
+        On Error GoTo SaveErr
 
         'Needed for updating view
         Application.DoEvents()
@@ -507,6 +510,9 @@ ExitLoop:
         End With        'with end
 
         MsgBox("Pictures are saved in: " & CurDir() & " directory.")
+        Exit Sub
+SaveErr:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Save pictures")
 
     End Sub
 

@@ -72,6 +72,20 @@ Public Class MeshTests
     End Sub
 
     <Fact>
+    Public Sub SavePicturesIntoAFolderThatCannotBeWrittenSaySo()
+        Dim main As MDIParent = Program.Main()
+        main.ReloadOutputData(Path.Combine(ProjectFileTests.WriteSamples(), "ship.msh"))
+        Dim dir As String = CurDir()
+        ChDir("/proc")
+        Try
+            Assert.Equal("Save pictures", Answered(Sub() Invoke(main, "miViewSavePictures_Click", Nothing, EventArgs.Empty)))
+            Assert.Equal("Save pictures", Answered(Sub() Invoke(main, "miViewSavePicturesPoiProperty_Click", Nothing, EventArgs.Empty)))
+        Finally
+            ChDir(dir)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SolverReloadsTheMeshOfTheCheckedDeck()
         Dim main As MDIParent = Program.Main()
         modMOLOH.LoadSMInputFile(WriteDeck())

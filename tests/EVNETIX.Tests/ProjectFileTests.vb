@@ -7,7 +7,7 @@ Imports System.IO
 Public Class ProjectFileTests
 
     ''' <summary>The sample hull lines, input deck and mesh, written to a new folder.</summary>
-    Private Shared Function WriteSamples() As String
+    Friend Shared Function WriteSamples() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "evnetix-project-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         File.WriteAllText(Path.Combine(dir, "ship.mli"), String.Join(vbCrLf, "Test hull lines", "100.0" & vbTab & "20.0" & vbTab & "2",
