@@ -98,7 +98,8 @@ Partial Public Class MDIParent
 
 SaveProjectErr:
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, "SaveProject")
-        Resume Next
+        ' Nothing was saved: the project stays changed and keeps its title.
+        If Not file_stream Is Nothing Then file_stream.Close()
 
     End Sub
 
@@ -315,6 +316,8 @@ SaveProjectErr:
                     Loop
                     Application.DoEvents()
                     SaveProject()
+                    ' A save that failed keeps the changes open rather than dropping them.
+                    If IsChanged Then Return True
                 Case MsgBoxResult.No
                 Case MsgBoxResult.Cancel
                     Return True
@@ -396,6 +399,8 @@ BeforeCloseErr:
     Private Sub ShadingOptions(ByVal sender As Object)
 
         Dim fra As OpenGLControlProfessional
+        ' With no view selected (the last one deleted) there is nothing to shade.
+        If iView < 0 Then Exit Sub
 
         ' The project is flagged as changed even when the click only clears the group.
         IsChanged = True
@@ -500,6 +505,7 @@ BeforeCloseErr:
     Private Sub ProjectionMode(ByVal sender As Object)
 
         Dim fram As MainForm
+        If iView < 0 Then Exit Sub
 
         fram = actOpenGL
 
@@ -542,14 +548,14 @@ BeforeCloseErr:
         Dim fram As MainForm
 
         fram = actOpenGL
-        ' The current action is stored as preaction before a new one is set.
-        fram.openGLControl1.preaction = fram.openGLControl1.action
 
         ' Clicking a checked item unchecks it and sets action back to preaction.
         If sender.Checked = True Then
             sender.Checked = False
             fram.openGLControl1.action = fram.openGLControl1.preaction
         Else
+            ' The current action is stored as preaction before a new one is set.
+            fram.openGLControl1.preaction = fram.openGLControl1.action
             tbbRotate.Checked = False
             tbbZoom.Checked = False
             tbbZoomFit.Checked = False

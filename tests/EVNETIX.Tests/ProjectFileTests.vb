@@ -128,6 +128,20 @@ Public Class ProjectFileTests
     End Sub
 
     <Fact>
+    Public Sub SaveThatFailsKeepsTheProjectChangedAndItsTitle()
+        Dim main As MDIParent = Program.Main()
+        Dim title As String = main.Text
+        modProject.IsChanged = True
+        modProject.FileName = Path.Combine(Path.GetTempPath(), "evnetix-missing-" & Guid.NewGuid().ToString("N"), "ship.evnetix")
+
+        Assert.Equal("SaveProject", Answered(Sub() main.miSaveReport_Click(Nothing, EventArgs.Empty)))
+
+        Assert.True(modProject.IsChanged)
+        Assert.Equal(title, main.Text)
+        modProject.FileName = "" : modProject.IsChanged = False
+    End Sub
+
+    <Fact>
     Public Sub NewLeavesTheSideTableEmpty()
         Dim main As MDIParent = Program.Main()
         SaveSampleProject(main, "ship.evnetix")

@@ -110,4 +110,31 @@ Public Class ViewTests
         Assert.Equal(CDbl(again.openGLControl1.rotAxis.x), b.vieVector.x)
     End Sub
 
+    <Fact>
+    Public Sub PanClickedAgainGoesBackToTheActionBefore()
+        Dim main As MDIParent = Program.Main()
+        NewView(main)
+        Dim control As openglFramework.OpenGLControl = modDrawings.actOpenGL.openGLControl1
+        control.action = openglFramework.OpenGLControl.actionType.None
+        main.miViePan.PerformClick()
+        Assert.Equal(openglFramework.OpenGLControl.actionType.Pan, control.action)
+        main.miViePan.PerformClick()
+        Assert.Equal(openglFramework.OpenGLControl.actionType.None, control.action)
+    End Sub
+
+    <Fact>
+    Public Sub ShadingAndProjectionWithEveryViewDeletedChangeNothing()
+        Dim main As MDIParent = Program.Main()
+        Do While modProject.Project.Views.Count > 0
+            SelectView(main, 0)
+            Invoke(main, "ctmVieDelete_Click", Nothing, EventArgs.Empty)
+        Loop
+        Assert.Equal(-1, modDrawings.iView)
+        Dim checks As Boolean() = {main.miVieShaShaded.Checked, main.miVieProPerspective.Checked}
+        main.miVieShaShaded.PerformClick()
+        main.miVieProPerspective.PerformClick()
+        Assert.Equal(checks, {main.miVieShaShaded.Checked, main.miVieProPerspective.Checked})
+        NewView(main)
+    End Sub
+
 End Class
