@@ -24,6 +24,9 @@ Partial Public Class MDIParent
     ' ---------------------------------------------------------------------------
     Private Sub MDIParent_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+        ' Numbers are written and read in the invariant culture from the start, not only once a
+        ' view window has loaded (MainForm_Load sets the same), so files never get decimal commas.
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         tslMDIStatus.Text = "Loading in progress, please wait..."
         AppIsBusy(Cursors.WaitCursor)
         ' The form stays hidden until projects, views and the explorer are set up. The DoEvents
@@ -107,10 +110,10 @@ Partial Public Class MDIParent
         For Each strLine In arsLine
             strShort = strLine
             arsShort = ParseLine(strShort, " ")
-            ' A segment containing a space is shortened to the first six characters of its first
-            ' word plus "~1", in the 8.3 short-name style, e.g. "Program Files" becomes
-            ' "Progra~1".
-            If UBound(arsShort) > 0 Then strShort = Mid(arsShort(0), 1, 6) & "~1"
+            ' A segment containing a space is shortened to the first six characters of its name
+            ' without spaces plus "~1", in the 8.3 short-name style, e.g. "Program Files" becomes
+            ' "Progra~1" and "My Apps" "MyApps~1".
+            If UBound(arsShort) > 0 Then strShort = Mid(Replace(strLine, " ", ""), 1, 6) & "~1"
             If SolverPath = "" Then
                 SolverPath = strShort
             Else
