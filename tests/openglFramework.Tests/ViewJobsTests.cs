@@ -161,6 +161,21 @@ namespace openglFramework.Tests
         }
 
         [Fact]
+        public void SmoothingAngleKeepsTheAveragedNormalsOneAVertex()
+        {
+            // A roof of two faces meeting at a ridge, its four vertices shared.
+            string file = Temp("roof.obj", "g roof\nv 0 0 0\nv 10 0 0\nv 10 5 5\nv 0 5 5\nv 10 10 0\nv 0 10 0\nf 1 2 3\nf 1 3 4\nf 4 3 5\nf 4 5 6\n");
+            WithView(200, 200, view =>
+            {
+                Assert.True((bool)Call(view, "ReadOBJ", file));
+                var mesh = view.entities.Cast<MeshSmooth>().Single();
+                mesh.NormalsAveraging = MeshSmooth.normalAveragingType.Averaged;
+                mesh.SmoothingAngle = 30;
+                Assert.Equal(mesh.nVertices, mesh.nNormals);
+            });
+        }
+
+        [Fact]
         public void KeysSelectDuplicateInvertDeleteAndZoom()
         {
             string file = Temp("lines.dxf", Dxf(Lines));

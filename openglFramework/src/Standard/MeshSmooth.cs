@@ -108,7 +108,7 @@ namespace openglFramework.Standard
 		public bool Welded { get { return weld; } }
 		public float WeldThresold { get { return weldThreshold; } }
 		/// <summary>
-		/// Always recomputes with the angle method, whatever the current mode is.
+		/// Recomputes the normals in the current mode; only AveragedByAngle uses the angle.
 		/// </summary>
 		public float SmoothingAngle 
 		{
@@ -116,7 +116,7 @@ namespace openglFramework.Standard
 			set 
 			{
 				smoothingAngle = value;
-				CalculateAveragedNormalsByAngle();
+				CalculateNormals();
 				BuildDisplayLists();
 			}
 		}
