@@ -291,8 +291,8 @@ SaveProjectErr:
     End Sub
 
     ''' <summary>
-    ''' Returns True when closing should stop (Cancel, or no file name chosen) and False when it may
-    ''' go on.
+    ''' Returns True when closing should stop (Cancel, no file name chosen, or a save that failed)
+    ''' and False when it may go on.
     ''' </summary>
     Public Function BeforeClose(ByVal sender As Object)
         'response if the project was changed
